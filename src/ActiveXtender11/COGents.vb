@@ -1,0 +1,216 @@
+Option Strict Off
+Option Explicit On
+
+Imports HYSYS
+Imports MSXML2
+Imports CAPEOPEN
+Imports STDMATCOLib
+Imports COIdentifiers
+
+Imports COGentCOMLibrary
+Namespace ActiveXtender11
+Module COGents
+    ''' <summary>
+    ''' Row indexes of the port matrix. PortMatrixFluidName is the largest, so the matrix has four
+    ''' rows, 0 to 3.
+    ''' </summary>
+    Public Enum PortMatrix_enum
+        PortMatrixPortName = 0
+        PortMatrixDir = 1
+        PortMatrixType = 2
+        PortMatrixFluidName = 3
+    End Enum
+    Public Enum Monitoring_Enum
+        monNo
+        monYes
+        monOnlyFailed
+    End Enum
+
+    Public Sub COGents_InterpretNotification(ByRef msg As String, ByRef ActX As ActiveXtension)
+        '*********************************************************************************
+        'COGents_InterpretNotification is a subroutine to interpret notification messages
+        'sent back by HYSYS
+        '*********************************************************************************
+        
+        Dim EDFConfig As InternalTextVariable
+        
+        ' "RDATAOnto" needs its own Case. It neither starts with "WDATA" nor equals "RDATA", so
+        ' the Else branch would otherwise raise error 100 for it.
+        Select Case msg
+            
+            Case "RDATAOnto"
+            
+            Case Else
+                ' A result of 1 means msg begins with "WDATA", compared case-insensitively, so
+                ' "wdata..." matches too.
+                If InStr(1, msg, "WDATA", CompareMethod.Text) = 1 Then
+                    'WDATA passes on changes in Variables located outside the COGent
+                    'so here the USER paased EDF config is read
+                    'connection to the flowsheet
+                    Dim leftMsg As String
+                    ' Strips the prefix: "WDATAFeed" gives "Feed".
+                    leftMsg = Right(msg, Len(msg) - Len("WDATA"))
+                    EDFConfig.Value = WDATA(ActX, leftMsg)
+                
+                ElseIf msg = "RDATA" Then
+                    'RDATA reports changes of properties from the unit's kernel to HYSYS
+                    'which means variables are exposed to HYSYS and can be read
+                    'here the new EDF config will be stored for the next WDATA
+                   RDATA(EDFConfig, ActX)
+                
+                ElseIf sameId(msg, "DisconnectPort") Then
+                    Dim EDF As String
+                    ' The parentheses pass a copy of Value, so WDATA cannot write back into
+                    ' EDFConfig through its ByRef parameter.
+                    EDF = WDATA(ActX, (EDFConfig.Value)) 'fetch the latest info from X = connect here
+                    disconnectPorts(EDF, ActX)
+                ElseIf msg = "Notify" Then
+                    Dim ZE_Listener As CapeMonitoring
+                    ' The constructor already attaches to the agent, and InitPMEListener attaches
+                    ' a second time.
+                    ZE_Listener = New CapeMonitoring()
+                    ZE_Listener.InitPMEListener()
+                ElseIf msg = "NotifyEnd" Then
+                Else
+                    ' Any message not handled above raises error 100 with source "Unit socket".
+                    ' "NotifyEnd" is accepted and ignores nothing.
+                    Err.Raise(100, "Unit socket", "notification message " & msg & " is not valid")
+                End If
+                
+        End Select
+    End Sub
+
+
+    ''' <summary>
+    ''' Builds "&lt;?xml version='1.0'?&gt;&lt;unit&gt;&lt;ports&gt;&lt;/ports&gt;&lt;/unit&gt;".
+    ''' ports_count() is read once, as the loop bound.
+    ''' </summary>
+    Private Function WDATA(ByRef ActX As ActiveXtension, Optional ByRef portName As String = "") As String
+        '*********************************************************************************
+        'WDATA is a function to pass changes in variables concerning the unit to COGent.dll
+        'i.e. creation of a new port, disconnecting any port
+        '*********************************************************************************
+        WDATA = "<?xml version='1.0'?>"
+        WDATA = WDATA & "<unit>"
+        'first the ports
+        '***************
+        WDATA = WDATA & "<ports>"
+        Dim i As Integer
+        For i = 1 To ActX.ports_count()
+        Next
+        WDATA = WDATA & "</ports>"
+        WDATA = WDATA & "</unit>"
+
+    End Function
+    ''' <summary>
+    ''' Each child of &lt;ports&gt; becomes one column, in document order. If there is no
+    ''' &lt;ports&gt; element, numPorts and XMLMatrix are left unchanged. If there are several, the
+    ''' last one wins.
+    ''' </summary>
+    Private Sub XMLStringToMatrix(ByRef content As String, ByRef numPorts As Integer, ByRef XMLMatrix(,) As String)
+        Dim i As Integer
+        '*********************************************************************************
+        'XMLSringToMatrix is a sub to decode the EDF config read in form a DOM document
+        'and to extract elementwise the ports and store them in a matrix together with the
+        'connection specs
+        '*********************************************************************************
+
+        Dim doc As DOMDocument60
+        doc = New DOMDocument60
+        doc.loadXML(content)
+        ' <unit nameOfUnit="Mixer"> ... </unit>
+        Dim childNodes As IXMLDOMNodeList
+        childNodes = doc.documentElement.childNodes
+        Dim child As IXMLDOMElement
+        Dim choiceParameter As IXMLDOMElement
+        Dim portsChild As IXMLDOMNodeList
+        For Each child In childNodes
+            'of the childNodes the <ports> -tag is extracted
+            If child.nodeName = "ports" Then
+                portsChild = child.childNodes
+                numPorts = portsChild.length
+                ' With three port elements the matrix runs (0 To 3, 0 To 2). With none, the upper
+                ' bound is -1 and the second dimension is empty.
+                ReDim XMLMatrix(0 To PortMatrix_enum.PortMatrixFluidName, 0 To numPorts - 1)
+                i = 0
+                For Each choiceParameter In portsChild
+                    ' A port without a direction keeps Nothing in its column. i still advances, so
+                    ' column i always matches the i-th element.
+                    If IsDBNull(choiceParameter.getAttribute("direction")) = False Then
+                        XMLMatrix(PortMatrix_enum.PortMatrixPortName, i) = CStr(choiceParameter.getAttribute("portName"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = CStr(choiceParameter.getAttribute("direction"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixType, i) = CStr(choiceParameter.getAttribute("portType"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixFluidName, i) = CStr(choiceParameter.getAttribute("nameOfFluid"))
+                    End If
+                    i = i + 1
+                Next choiceParameter
+            End If
+        Next child
+    End Sub
+    Private Sub RDATA(ByRef EDFConfig As HYSYS.InternalTextVariable, ByRef ActX As ActiveXtension)
+    '*********************************************************************************
+    'RDATA is a function to find out, if and how many ports must be created new
+    '*********************************************************************************
+        Dim i As Integer
+        Dim numOfports As Integer
+        Dim XMLMatrix(,) As String
+        Dim j As Integer
+        'the DOM object is analysed and stored in a matrix
+        XMLStringToMatrix((EDFConfig.Value), numOfports, XMLMatrix)
+        Dim noPortsGoodOne As Integer
+        'creation of ports
+        For i = 0 To numOfports - 1
+            'count how many ports exist already
+            noPortsGoodOne = ActX.ports_count()
+            Dim portExists As Boolean
+            ' The comparison is exact and case-sensitive. An empty column holds Nothing, which
+            ' equals "" in VB, so portExists becomes False. Any other value keeps the previous
+            ' port's portExists, because a Dim without an initializer inside a loop is not reset
+            ' on each pass.
+            If XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = "Inlet" Then
+                portExists = True
+            ElseIf XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = "Outlet" Then
+                portExists = True
+            ElseIf XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = "" Then
+                portExists = False
+            End If
+
+            If portExists = True Then
+                ' The loop bound is fixed on entry, so reassigning noPortsGoodOne inside the loop
+                ' does not change the number of passes.
+                For j = 1 To noPortsGoodOne
+                    noPortsGoodOne = ActX.ports_count()
+                Next
+            End If
+
+        Next i
+        ' Runs once after all ports are processed, even when numOfports is 0.
+        postChangeConnections(ActX)
+
+    End Sub
+
+    Private Sub RDATAOnto(ByRef EDFConfig As HYSYS.InternalTextVariable, ByRef ActX As ActiveXtension)
+       '*********************************************************************************
+    'RDATAOnto is a function to compare porst of an old with the new unit. all ports
+    'are analysed. if the content has been changed, hysys will work on it. 
+    '*********************************************************************************
+        
+  
+    End Sub
+  
+   
+    Private Sub postChangeConnections(ByRef ActX As ActiveXtension)
+        ActX.UnitValidate("")
+    End Sub
+    Public Sub COGents_ForwardMonitoring(ByRef myparam As ICapeParameter, ByRef userVal As Object, _
+            ByRef PMCName As String, ByRef varName As String, ByRef myListener As PMEinterfaces.ICapeListener)
+        Dim errorDescription As String
+        ' errorDescription starts as Nothing. Validate fills it through its ByRef argument before
+        ' it is forwarded.
+        myparam.Validate(errorDescription)
+        ' The parentheses pass the parameter value as a copy, so the listener cannot change
+        ' myparam.value.
+        myListener.SetVariableChanged(PMCName, varName, (myparam.value), errorDescription)
+    End Sub
+End Module
+End Namespace
