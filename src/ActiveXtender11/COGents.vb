@@ -147,6 +147,20 @@ Module COGents
             End If
         Next child
     End Sub
+    ''' <summary>
+    ''' Disconnects each port of the XML configuration that names a connected fluid.
+    ''' </summary>
+    Private Sub disconnectPorts(ByRef EDF As String, ByRef ActX As ActiveXtension)
+        Dim numPorts As Integer
+        Dim XMLMatrix(,) As String
+        XMLStringToMatrix(EDF, numPorts, XMLMatrix)
+        For i As Integer = 0 To numPorts - 1
+            If Len(XMLMatrix(PortMatrix_enum.PortMatrixFluidName, i)) > 0 Then
+                ActX.Disconnect(XMLMatrix(PortMatrix_enum.PortMatrixDir, i), XMLMatrix(PortMatrix_enum.PortMatrixType, i), _
+                                XMLMatrix(PortMatrix_enum.PortMatrixPortName, i), XMLMatrix(PortMatrix_enum.PortMatrixFluidName, i))
+            End If
+        Next
+    End Sub
     Private Sub RDATA(ByRef EDFConfig As HYSYS.InternalTextVariable, ByRef ActX As ActiveXtension)
     '*********************************************************************************
     'RDATA is a function to find out, if and how many ports must be created new

@@ -17,7 +17,7 @@ Friend Module COIdentifiers
 
     Public Const CAPE_BAD_INT As Short = -1
     ''' <summary>
-    ''' Negative Short codes that paramCAPEType returns in place of eCapeParamType members and that
+    ''' Negative Short codes that paramCAPEType returns in place of CapeParamType members and that
     ''' paramTypeName names.
     ''' </summary>
     Public Const CAPE_BAD_EMPTY As Short = -2
@@ -1045,27 +1045,27 @@ procerror:
         End Select
     End Function
 
-    Public Function CAPEVBtypesMatch(ByRef vbtype As VariantType, ByRef capeType As CAPEOPEN.eCapeParamType) As Boolean
+    Public Function CAPEVBtypesMatch(ByRef vbtype As VariantType, ByRef capeType As CAPEOPEN.CapeParamType) As Boolean
         CAPEVBtypesMatch = paramCAPEType(vbtype) = capeType
     End Function
 
-    Public Function paramCAPEType(ByRef partype As VariantType) As CAPEOPEN.eCapeParamType
-        Dim t As CAPEOPEN.eCapeParamType
+    Public Function paramCAPEType(ByRef partype As VariantType) As CAPEOPEN.CapeParamType
+        Dim t As CAPEOPEN.CapeParamType
         ' Array variant types carry the vbArray flag (8192) added to the element type; for
         ' example, an array of Double is 8192 + 5 = 8197. So anything above 8192 is reported as
         ' CAPE_ARRAY, while exactly 8192 falls through to Case Else.
         If partype > vbArray Then
-            t = CAPEOPEN.eCapeParamType.CAPE_ARRAY
+            t = CAPEOPEN.CapeParamType.CAPE_ARRAY
         Else
             Select Case partype
                 Case VariantType.Double
-                    t = CAPEOPEN.eCapeParamType.CAPE_REAL
+                    t = CAPEOPEN.CapeParamType.CAPE_REAL
                 Case VariantType.Integer
-                    t = CAPEOPEN.eCapeParamType.CAPE_INT
+                    t = CAPEOPEN.CapeParamType.CAPE_INT
                 Case VariantType.Boolean
-                    t = CAPEOPEN.eCapeParamType.CAPE_BOOLEAN
+                    t = CAPEOPEN.CapeParamType.CAPE_BOOLEAN
                 Case VariantType.String
-                    t = CAPEOPEN.eCapeParamType.CAPE_OPTION
+                    t = CAPEOPEN.CapeParamType.CAPE_OPTION
                 Case VariantType.Short
                     ' The CAPE_BAD_* Short codes stand in for enum results here, and paramTypeName
                     ' turns them back into text.
@@ -1082,18 +1082,18 @@ procerror:
     End Function
 
 
-    Public Function paramVBType(ByRef partype As CAPEOPEN.eCapeParamType) As VariantType
+    Public Function paramVBType(ByRef partype As CAPEOPEN.CapeParamType) As VariantType
         Dim t As VariantType
         Select Case partype
-            Case CAPEOPEN.eCapeParamType.CAPE_ARRAY
+            Case CAPEOPEN.CapeParamType.CAPE_ARRAY
                 t = VariantType.Array
-            Case CAPEOPEN.eCapeParamType.CAPE_REAL
+            Case CAPEOPEN.CapeParamType.CAPE_REAL
                 t = VariantType.Double
-            Case CAPEOPEN.eCapeParamType.CAPE_INT
+            Case CAPEOPEN.CapeParamType.CAPE_INT
                 t = VariantType.Integer
-            Case CAPEOPEN.eCapeParamType.CAPE_BOOLEAN
+            Case CAPEOPEN.CapeParamType.CAPE_BOOLEAN
                 t = VariantType.Boolean
-            Case CAPEOPEN.eCapeParamType.CAPE_OPTION
+            Case CAPEOPEN.CapeParamType.CAPE_OPTION
                 t = VariantType.String
             Case Else
                 t = VariantType.Object
@@ -1101,17 +1101,17 @@ procerror:
         paramVBType = t
     End Function
 
-    Public Function paramTypeName(ByRef partype As CAPEOPEN.eCapeParamType) As String
+    Public Function paramTypeName(ByRef partype As CAPEOPEN.CapeParamType) As String
         Select Case partype
-            Case CAPEOPEN.eCapeParamType.CAPE_ARRAY
+            Case CAPEOPEN.CapeParamType.CAPE_ARRAY
                 paramTypeName = CAPE_ARRAY_STR
-            Case CAPEOPEN.eCapeParamType.CAPE_REAL
+            Case CAPEOPEN.CapeParamType.CAPE_REAL
                 paramTypeName = CAPE_REAL_STR
-            Case CAPEOPEN.eCapeParamType.CAPE_INT
+            Case CAPEOPEN.CapeParamType.CAPE_INT
                 paramTypeName = CAPE_INT_STR
-            Case CAPEOPEN.eCapeParamType.CAPE_BOOLEAN
+            Case CAPEOPEN.CapeParamType.CAPE_BOOLEAN
                 paramTypeName = CAPE_BOOLEAN_STR
-            Case CAPEOPEN.eCapeParamType.CAPE_OPTION
+            Case CAPEOPEN.CapeParamType.CAPE_OPTION
                 paramTypeName = CAPE_OPTION_STR
             Case CAPE_BAD_INT
                 paramTypeName = "(Non-long) integer"
@@ -1126,20 +1126,20 @@ procerror:
         End Select
     End Function
 
-    Public Function paramType(ByRef partypeName As String) As CAPEOPEN.eCapeParamType
+    Public Function paramType(ByRef partypeName As String) As CAPEOPEN.CapeParamType
         ' Exact, case-sensitive names. An unmatched name leaves the function's default enum value
         ' of zero.
         Select Case partypeName
             Case CAPE_ARRAY_STR
-                paramType = CAPEOPEN.eCapeParamType.CAPE_ARRAY
+                paramType = CAPEOPEN.CapeParamType.CAPE_ARRAY
             Case CAPE_REAL_STR
-                paramType = CAPEOPEN.eCapeParamType.CAPE_REAL
+                paramType = CAPEOPEN.CapeParamType.CAPE_REAL
             Case CAPE_INT_STR
-                paramType = CAPEOPEN.eCapeParamType.CAPE_INT
+                paramType = CAPEOPEN.CapeParamType.CAPE_INT
             Case CAPE_BOOLEAN_STR
-                paramType = CAPEOPEN.eCapeParamType.CAPE_BOOLEAN
+                paramType = CAPEOPEN.CapeParamType.CAPE_BOOLEAN
             Case CAPE_OPTION_STR
-                paramType = CAPEOPEN.eCapeParamType.CAPE_OPTION
+                paramType = CAPEOPEN.CapeParamType.CAPE_OPTION
         End Select
 
     End Function

@@ -164,7 +164,7 @@ Err_Renamed:
         On Error GoTo Err_Renamed
         ' Same pattern as Initialize: success is reported after the call, and failure goes to the
         ' handler.
-        If m_unitVersion = CAPEOPEN.COIdentifiers.COVersions.COV110 Then m_unit110.Calculate()
+        If m_unitVersion = COIdentifiers.COVersions.COV110 Then m_unit110.Calculate()
         If m_Listener IsNot Nothing Then
             m_Listener.MethodExecuted(m_unitId.ComponentName, "calculate", True)
         End If

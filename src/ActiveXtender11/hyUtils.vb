@@ -621,13 +621,13 @@ Public Function setHyVariable(ByRef hyvar As HYSYS._IRoot, ByRef varval As Objec
 			GoTo leave
 		End If
 		If Len(unit) = 0 Then
-			hyvar = varval
+			CObj(hyvar).Values = varval
 			GoTo leave
 		End If
 		CObj(hyvar).SetValues(varval, unit)
 	Else
 		If Len(unit) = 0 Then
-			hyvar = varval
+			CObj(hyvar).Value = varval
 			GoTo leave
 		End If
 		CObj(hyvar).setValue(varval, unit)

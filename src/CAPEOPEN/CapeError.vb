@@ -8,7 +8,7 @@ Namespace CAPEOPEN
 ''' These values cross COM as integers, so they must stay as declared to match the CAPE-OPEN type
 ''' library.
 ''' </summary>
-<Guid("678C0B04-7D66-11D2-A67D-00105A42887F"), TypeIdentifier("4a5e2e81-c093-11d4-9f1b-0010a4d198c2", "CAPEOPEN.CapeValidationStatus")> _
+<Guid("678C0B04-7D66-11D2-A67D-00105A42887F")> _
 Public Enum CapeValidationStatus
   CAPE_NOT_VALIDATED = 0
   CAPE_INVALID = 1
@@ -18,7 +18,7 @@ End Enum
   ''' <summary>
   ''' Says whether a parameter can be read, written or both.
   ''' </summary>
-  <Guid("678C0B03-7D66-11D2-A67D-00105A42887F"), TypeIdentifier("4a5e2e81-c093-11d4-9f1b-0010a4d198c2", "CAPEOPEN.CapeParamMode")> _
+  <Guid("678C0B03-7D66-11D2-A67D-00105A42887F")> _
   Public Enum CapeParamMode
     CAPE_INPUT = 0
     CAPE_OUTPUT = 1
@@ -28,7 +28,7 @@ End Enum
   ''' <summary>
   ''' Tells which specialised spec interface a parameter's Specification object supports.
   ''' </summary>
-  <Guid("678C0B02-7D66-11D2-A67D-00105A42887F"), TypeIdentifier("4a5e2e81-c093-11d4-9f1b-0010a4d198c2", "CAPEOPEN.CapeParamType")> _
+  <Guid("678C0B02-7D66-11D2-A67D-00105A42887F")> _
   Public Enum CapeParamType
     CAPE_REAL = 0
     CAPE_INT = 1
@@ -40,7 +40,7 @@ End Enum
 ''' <summary>
 ''' Port direction as seen from the unit.
 ''' </summary>
-<Guid("678C0B05-7D66-11D2-A67D-00105A42887F"), TypeIdentifier("4a5e2e81-c093-11d4-9f1b-0010a4d198c2", "CAPEOPEN.CapePortDirection")> _
+<Guid("678C0B05-7D66-11D2-A67D-00105A42887F")> _
 Public Enum CapePortDirection
   CAPE_INLET = 0
   CAPE_OUTLET = 1
@@ -50,7 +50,7 @@ End Enum
 ''' <summary>
 ''' Kind of object a port carries.
 ''' </summary>
-<Guid("678C0B06-7D66-11D2-A67D-00105A42887F"), TypeIdentifier("4a5e2e81-c093-11d4-9f1b-0010a4d198c2", "CAPEOPEN.CapePortType")> _
+<Guid("678C0B06-7D66-11D2-A67D-00105A42887F")> _
 Public Enum CapePortType
   CAPE_MATERIAL = 0
   CAPE_ENERGY = 1
@@ -58,5 +58,13 @@ Public Enum CapePortType
   CAPE_ANY = 3
 End Enum
 
+
+''' <summary>
+''' Error kinds as HRESULTs, counted up from &H80040500. Only the members the code uses are declared.
+''' </summary>
+<Guid("678C0B01-7D66-11D2-A67D-00105A42887F")> _
+Public Enum eCapeErrorInterfaceHR_tag
+  ECapeUnknownHR = &H80040501
+End Enum
 
 End Namespace

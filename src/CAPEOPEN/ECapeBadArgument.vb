@@ -5,7 +5,7 @@ Namespace CAPEOPEN
 ''' <summary>
 ''' Error raised when an argument is rejected. The Guid must match the registered interface.
 ''' </summary>
-<ComImport(), Guid("E29E42B3-E481-45C6-A737-78F4A7FC0391"), TypeIdentifier()> _
+<ComImport(), Guid("E29E42B3-E481-45C6-A737-78F4A7FC0391")> _
 Public Interface ECapeBadArgument
 
   ''' <summary>

@@ -6,7 +6,7 @@ Namespace CAPEOPEN
 ''' Error details a CAPE-OPEN component exposes. Member order and DispIds must match the registered
 ''' interface.
 ''' </summary>
-<ComImport(), Guid("678C0B11-7D66-11D2-A67D-00105A42887F"), TypeIdentifier()> _
+<ComImport(), Guid("678C0B11-7D66-11D2-A67D-00105A42887F")> _
 Public Interface ECapeUser
   <DispId(1)> ReadOnly Property code() As Integer
   <DispId(2)> ReadOnly Property description() As <MarshalAs(UnmanagedType.BStr)> String

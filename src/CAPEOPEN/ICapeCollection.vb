@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports System.Runtime.CompilerServices
 
 Namespace CAPEOPEN
-<ComImport(), Guid("678C099A-0093-11D2-A67D-00105A42887F"), TypeIdentifier()> _
+<ComImport(), Guid("678C099A-0093-11D2-A67D-00105A42887F")> _
 Public Interface ICapeCollection
   ''' <summary>
   ''' id is a VARIANT, so an item may be looked up by index or by name.

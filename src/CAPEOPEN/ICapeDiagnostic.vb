@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports System.Runtime.CompilerServices
 
 Namespace CAPEOPEN
-<ComImport(), Guid("678C0A9D-0100-11D2-A67D-00105A42887F"), TypeIdentifier()> _
+<ComImport(), Guid("678C0A9D-0100-11D2-A67D-00105A42887F")> _
 Public Interface ICapeDiagnostic
 
   ''' <summary>

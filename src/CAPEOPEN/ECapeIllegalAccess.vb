@@ -1,0 +1,11 @@
+Imports System.Runtime.InteropServices
+Imports System.Runtime.CompilerServices
+
+Namespace CAPEOPEN
+''' <summary>
+''' Marks the kind of a CAPE-OPEN error; the details come through ECapeRoot and ECapeUser.
+''' </summary>
+<ComImport(), Guid("678C0B25-7D66-11D2-A67D-00105A42887F")> _
+Public Interface ECapeIllegalAccess
+End Interface
+End Namespace

@@ -1,0 +1,100 @@
+Imports System.Windows.Forms
+Imports ActiveXtender11
+
+''' <summary>
+''' Plays the host's part for a test, as the example does: a case with a feed (25 C, 200 kPa,
+''' 100 kgmole/h, mole fractions 0.3 and 0.7) and the empty streams S2 and S3, and the extension
+''' added to it as an operation hosting the sample splitter.
+''' </summary>
+Friend Class TestCase
+    Public ReadOnly SimCase As HYSYS.SimulationCase
+    Public ReadOnly Container As HYSYS.ExtnUnitOperationContainer
+    Public ReadOnly Extension As ActiveXtension
+
+    Public Sub New(Optional ByVal buildNumber As Integer = 0)
+        SimCase = New HYSYS.SimulationCase(New HYSYS.FluidPackage("Peng-Robinson", New String() {"Methane", "Ethane"}), buildNumber)
+        Dim feed As HYSYS.ProcessStream = SimCase.Flowsheet.AddMaterialStream("Feed")
+        feed.Temperature.SetValue(25, "C")
+        feed.Pressure.SetValue(200, "kPa")
+        feed.MolarFlow.SetValue(100, "kgmole/h")
+        feed.MolarFractions.Values = New Double() {0.3, 0.7}
+        SimCase.Flowsheet.AddMaterialStream("S2")
+        SimCase.Flowsheet.AddMaterialStream("S3")
+        Container = NewContainer()
+        Extension = AddExtension(Container, False)
+    End Sub
+
+    Public Function NewContainer() As HYSYS.ExtnUnitOperationContainer
+        Dim c As New HYSYS.ExtnUnitOperationContainer(SimCase.Flowsheet, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveXtender11.EDF"))
+        c.FindVariable("extensionProgID").Variable.Value = "CapeSample.Splitter"
+        Return c
+    End Function
+
+    Public Shared Function AddExtension(ByVal c As HYSYS.ExtnUnitOperationContainer, ByVal recalling As Boolean) As ActiveXtension
+        Dim x As HYSYS.ExtnUnitOperation = CreateObject("ActiveXtender11.ActiveXtension")
+        c.Extension = x
+        x.Initialize(c, recalling)
+        Return x
+    End Function
+
+    Public ReadOnly Property Unit() As CapeSample.Splitter
+        Get
+            Return Extension.capeunit.getUnit()
+        End Get
+    End Property
+
+    Public Function Port(ByVal name As String) As CAPEOPEN.ICapeUnitPort
+        Return CType(Unit.ports, CAPEOPEN.ICapeCollection).Item(name)
+    End Function
+
+    Public Function Param(ByVal name As String) As CAPEOPEN.ICapeParameter
+        Return CType(Unit.parameters, CAPEOPEN.ICapeCollection).Item(name)
+    End Function
+
+    Public Function Stream(ByVal name As String) As HYSYS.ProcessStream
+        Return SimCase.Flowsheet.Streams.Item(name)
+    End Function
+
+    ''' <summary>
+    ''' Opens the configuration view as the host does and runs the action on the form while it is
+    ''' shown; a form still open afterwards is hidden, which ends the view.
+    ''' </summary>
+    Public Sub WithView(ByVal action As Action(Of frmConfigureUnit))
+        WhenShown(Of frmConfigureUnit)(action)
+        Extension.View()
+        RethrowFailure()
+    End Sub
+
+    Private Shared m_failure As Exception
+
+    ''' <summary>
+    ''' Runs the action on the next form of type T to be shown, from the form's own message loop.
+    ''' </summary>
+    Public Shared Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                If frm Is Nothing Then Return
+                timer.Stop()
+                timer.Dispose()
+                Try
+                    action(frm)
+                Catch ex As Exception
+                    If m_failure Is Nothing Then m_failure = ex
+                End Try
+                If frm.Visible Then frm.Hide()
+            End Sub
+        timer.Start()
+    End Sub
+
+    Public Shared Sub RethrowFailure()
+        Dim failure As Exception = m_failure
+        m_failure = Nothing
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    Public Shared Function Column(ByVal grid As DataGridView, ByVal col As Integer) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells(col).Value)).ToArray()
+    End Function
+End Class
