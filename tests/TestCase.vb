@@ -94,6 +94,33 @@ Friend Class TestCase
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
+    ''' <summary>
+    ''' Raises one of the control's events (OnClick, OnKeyPress, OnKeyDown ...) as the user's
+    ''' mouse or keyboard does.
+    ''' </summary>
+    Public Shared Sub Raise(ByVal ctl As Control, ByVal onEvent As String, ByVal args As EventArgs)
+        GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, New Object() {args})
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the cell of the grid.
+    ''' </summary>
+    Public Shared Sub ClickCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal col As Integer)
+        grid.CurrentCell = grid.Rows(row).Cells(col)
+        Raise(grid, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the value cell of the grid on the tab, types the text into the combo and presses
+    ''' Enter.
+    ''' </summary>
+    Public Shared Sub EnterInCell(ByVal frm As frmConfigureUnit, ByVal tab As Integer, ByVal row As Integer, ByVal text As String)
+        frm.SSTab1.SelectedIndex = tab
+        ClickCell(If(tab = 0, frm.fgConnections, frm.fgVariables), row, If(tab = 0, 3, 5))
+        frm.cboEntries.Text = text
+        Raise(frm.cboEntries, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+    End Sub
+
     Public Shared Function Column(ByVal grid As DataGridView, ByVal col As Integer) As String()
         Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells(col).Value)).ToArray()
     End Function
