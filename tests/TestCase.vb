@@ -70,11 +70,11 @@ Friend Class TestCase
     ''' <summary>
     ''' Runs the action on the next form of type T to be shown, from the form's own message loop.
     ''' </summary>
-    Public Shared Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+    Public Shared Sub WhenShown(Of T As Form)(ByVal action As Action(Of T), Optional ByVal which As Func(Of T, Boolean) = Nothing)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
-                Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                Dim frm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (which Is Nothing OrElse which(f)))
                 If frm Is Nothing Then Return
                 timer.Stop()
                 timer.Dispose()
@@ -88,6 +88,16 @@ Friend Class TestCase
         timer.Start()
     End Sub
 
+    ''' <summary>
+    ''' Answers the next message box with the button of that text.
+    ''' </summary>
+    Public Shared Sub AnswerMessageBox(ByVal answer As String)
+        WhenShown(Of Form)(Sub(box)
+                               Dim button As Button = box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = answer)
+                               button.PerformClick()
+                           End Sub, Function(f) f.GetType().Name.Contains("MessageBox"))
+    End Sub
+
     Public Shared Sub RethrowFailure()
         Dim failure As Exception = m_failure
         m_failure = Nothing
@@ -99,7 +109,7 @@ Friend Class TestCase
     ''' mouse or keyboard does.
     ''' </summary>
     Public Shared Sub Raise(ByVal ctl As Control, ByVal onEvent As String, ByVal args As EventArgs)
-        GetType(Control).GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, New Object() {args})
+        ctl.GetType().GetMethod(onEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, New Object() {args})
     End Sub
 
     ''' <summary>
