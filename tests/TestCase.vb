@@ -94,6 +94,9 @@ Friend Class TestCase
     Public Shared Sub AnswerMessageBox(ByVal answer As String)
         WhenShown(Of Form)(Sub(box)
                                Dim button As Button = box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = answer)
+                               ' Mono leaves the box undisposed; owned, its finalizer would lay out the
+                               ' owner after the fonts are gone.
+                               box.Owner = Nothing
                                button.PerformClick()
                            End Sub, Function(f) f.GetType().Name.Contains("MessageBox"))
     End Sub

@@ -100,7 +100,11 @@ Module Utils
     Public Function showUp(ByRef frm As System.Windows.Forms.Form, Optional ByRef amode As FormShowStyle = FormShowStyle.Modal, Optional ByRef topMost As Boolean = False)
         If amode = FormShowStyle.Modal Then
             'Note: using showDialog the form will not be showed in taskbar neither it will be maximized or minimized ..
+            ' Mono leaves the other forms disabled when a dialog ends by hiding itself, so those
+            ' that were enabled are enabled again.
+            Dim others As New List(Of System.Windows.Forms.Form)(System.Windows.Forms.Application.OpenForms.OfType(Of System.Windows.Forms.Form)().Where(Function(f) f.Enabled))
             frm.ShowDialog()
+            others.ForEach(Sub(f) f.Enabled = True)
 
         Else
             frm.Show()
