@@ -556,33 +556,34 @@ Public Class Splitter
 
     Public Sub Calculate() Implements ICapeUnit.Calculate
         If m_status <> CapeValidationStatus.CAPE_VALID Then Throw fail("Calculate", "The unit is not valid")
-        Dim T, P, F, x As Object
         Try
+            Dim T, P, F, x As Object
             Dim feed As ICapeThermoMaterial = material("Feed")
             feed.GetOverallProp("temperature", Nothing, T)
             feed.GetOverallProp("pressure", Nothing, P)
             feed.GetOverallProp("totalFlow", "mole", F)
             feed.GetOverallProp("fraction", "mole", x)
+            If Not (T(0) > 0 And P(0) > 0 And F(0) >= 0) Then Throw New ArgumentException("The feed's temperature, pressure or flow is not known")
+            Dim fractions As Double() = param("SplitFractions")
+            Dim productP As Double = P(0) - param("PressureDrop")
+            Dim flows(fractions.Length) As Double
+            flows(0) = F(0)
+            For i As Integer = 1 To fractions.Length
+                Dim product As ICapeThermoMaterial = material("Product" & i)
+                flows(i) = F(0) * fractions(i - 1)
+                product.SetOverallProp("temperature", Nothing, T)
+                product.SetOverallProp("pressure", Nothing, New Double() {productP})
+                product.SetOverallProp("totalFlow", "mole", New Double() {flows(i)})
+                product.SetOverallProp("fraction", "mole", x)
+                CType(product, ICapeThermoEquilibriumRoutine).CalcEquilibrium(New Object() {"temperature", Nothing, "Overall"}, New Object() {"pressure", Nothing, "Overall"}, "Unspecified")
+            Next
+            m_lastFlows = flows
+            m_lastT = T(0)
+            m_lastP = New Double() {P(0), productP}
+            m_lastComposition = x
         Catch ex As Exception
-            Throw fail("Calculate", "The feed's state is not known: " & ex.Message)
+            Throw fail("Calculate", ex.Message)
         End Try
-        Dim fractions As Double() = param("SplitFractions")
-        Dim productP As Double = P(0) - param("PressureDrop")
-        Dim flows(fractions.Length) As Double
-        flows(0) = F(0)
-        For i As Integer = 1 To fractions.Length
-            Dim product As ICapeThermoMaterial = material("Product" & i)
-            flows(i) = F(0) * fractions(i - 1)
-            product.SetOverallProp("temperature", Nothing, T)
-            product.SetOverallProp("pressure", Nothing, New Double() {productP})
-            product.SetOverallProp("totalFlow", "mole", New Double() {flows(i)})
-            product.SetOverallProp("fraction", "mole", x)
-            CType(product, ICapeThermoEquilibriumRoutine).CalcEquilibrium(New Object() {"temperature", Nothing, "Overall"}, New Object() {"pressure", Nothing, "Overall"}, "Unspecified")
-        Next
-        m_lastFlows = flows
-        m_lastT = T(0)
-        m_lastP = New Double() {P(0), productP}
-        m_lastComposition = x
     End Sub
 #End Region
 

@@ -67,7 +67,9 @@ Namespace ActiveXtender11
             HyTraceMsg(m_container, "The unit was not calculated. " & statusText(0))
             Exit Sub
         End If
+        On Error GoTo calculateFailed
         m_unit.Calculate()
+        On Error GoTo failed
         For i = 1 To m_materials.Count()
             mat = m_materials.Item(i)
             If mat.ConnectedPortDirection = OUTLET_STR Then
@@ -81,10 +83,15 @@ Namespace ActiveXtender11
         Next
         m_status = hyUtils.COStatus_enum.csSolvedOK
         Exit Sub
-failed:
+calculateFailed:
         m_status = hyUtils.COStatus_enum.csCalculateFailed
         m_statusMsg = Err.Description
         TraceCOError(Nothing, CALCULATE_FAILED & " ")
+        Exit Sub
+failed:
+        m_status = hyUtils.COStatus_enum.csCalculateFailed
+        m_statusMsg = Err.Description
+        HyTraceMsg(m_container, UNEXPECTED_ERROR & "solving: " & Err.Description)
     End Sub
 
     ''' <summary>
