@@ -422,9 +422,9 @@ Namespace ActiveXtender11
         '
         '_SSTab1_TabPage2
         '
-        Me._SSTab1_TabPage2.Controls.Add(Me.Frame2)
         Me._SSTab1_TabPage2.Controls.Add(Me.ComponentName)
         Me._SSTab1_TabPage2.Controls.Add(Me.ComponentDescription)
+        Me._SSTab1_TabPage2.Controls.Add(Me.Frame2)
         Me._SSTab1_TabPage2.Location = New System.Drawing.Point(4, 29)
         Me._SSTab1_TabPage2.Name = "_SSTab1_TabPage2"
         Me._SSTab1_TabPage2.Size = New System.Drawing.Size(617, 394)
