@@ -117,7 +117,20 @@ failed:
         End Select
     End Sub
 
+    ''' <summary>
+    ''' A new value of ArrayExportedVar goes into the exported array item.
+    ''' </summary>
     Public Sub VariableChanged(ByVal Variable As HYSYS.InternalVariableWrapper) Implements HYSYS.ExtnUnitOperation.VariableChanged
+        Select Case Variable.Name
+            Case VAR_EXPORTED
+                If Len(m_varToExport) = 0 Then Exit Sub
+                Dim p As ICapeParameter = getParamByName(m_varToExport)
+                Dim values As Object = p.value
+                If values(m_exportedIndex) <> Variable.Variable.Value Then
+                    values(m_exportedIndex) = Variable.Variable.Value
+                    p.value = values
+                End If
+        End Select
     End Sub
 
     Public Function VariableChanging(ByVal Variable As HYSYS.InternalVariableWrapper) As Boolean Implements HYSYS.ExtnUnitOperation.VariableChanging
@@ -193,8 +206,17 @@ failed:
         End Get
         Set(ByVal Value As String)
             m_varToExport = Value
+            mirrorExportedItem()
         End Set
     End Property
+
+    ''' <summary>
+    ''' ArrayExportedVar takes the value of the exported array item.
+    ''' </summary>
+    Private Sub mirrorExportedItem()
+        If Len(m_varToExport) = 0 Then Exit Sub
+        setHyVar(m_container, VAR_EXPORTED, getParamByName(m_varToExport).value(m_exportedIndex))
+    End Sub
 
     ''' <summary>
     ''' True makes the next FillVariablesMatrix (and FillConnectionsMatrix) rebuild the rows.
@@ -470,6 +492,7 @@ failed:
         Dim msg As String = ""
         If p.Validate(msg) Then msg = ""
         forwardMonitoring(p, varName)
+        If varName = m_varToExport Then mirrorExportedItem()
         Return msg
     End Function
 
