@@ -29,6 +29,17 @@ Public Class Agent
     Implements ICapeListener
     Public ReadOnly Received As New List(Of String)
 
+    ''' <summary>
+    ''' The agent runs, so that GetObject(, "PMEAgent.Agent") attaches to it, until it stops.
+    ''' </summary>
+    Public Sub Start()
+        ActiveXtender11.RegisterRunning("PMEAgent.Agent", Me)
+    End Sub
+
+    Public Sub [Stop]()
+        ActiveXtender11.RevokeRunning("PMEAgent.Agent")
+    End Sub
+
     Public Sub MethodExecuted(ByRef PMCName As String, ByRef methodName As String, ByRef succeeded As Boolean) Implements ICapeListener.MethodExecuted
         Received.Add("MethodExecuted(" & PMCName & ", " & methodName & ", " & succeeded & ")")
     End Sub

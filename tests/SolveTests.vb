@@ -16,12 +16,6 @@ Public Class SolveTests
         Return t
     End Function
 
-    Private Shared Function Status(ByVal t As TestCase) As String
-        Dim s As New HYSYS.ObjectStatus
-        CType(t.Extension, HYSYS.ExtnUnitOperation).StatusQuery(s)
-        Return String.Join(" | ", s.Conditions.Select(Function(c) c.Key.ToString() & ": " & c.Value))
-    End Function
-
     <Fact>
     Public Sub SolvingSplitsTheFeedIntoTheProducts()
         Dim t As TestCase = Configured("0.4", "0.6")
@@ -32,7 +26,7 @@ Public Class SolveTests
         Assert.Equal(25, s2.Temperature.GetValue("C"), 6)
         Assert.Equal(New Double() {0.3, 0.7}, s2.MolarFractions.Values)
         Assert.Equal(60, t.Stream("S3").MolarFlow.GetValue("kgmole/h"), 6)
-        Assert.Equal("slOK: " & hySOLVED, Status(t))
+        Assert.Equal("slOK: " & hySOLVED, t.Status())
     End Sub
 
     <Fact>
@@ -44,7 +38,7 @@ Public Class SolveTests
         CType(t.Extension, HYSYS.ExtnUnitOperation).Execute(False)
         Assert.Equal(40, t.Stream("S2").MolarFlow.GetValue("kgmole/h"), 6)
         Assert.Equal(60, t.Stream("S3").MolarFlow.GetValue("kgmole/h"), 6)
-        Assert.StartsWith("slError: " & hyINVALIDPARAMS & "SplitFractions", Status(t))
+        Assert.StartsWith("slError: " & hyINVALIDPARAMS & "SplitFractions", t.Status())
         Assert.Contains("not calculated", t.SimCase.TraceLines.Last())
         Assert.Contains("sum to 0.9", t.SimCase.TraceLines.Last())
     End Sub
@@ -58,7 +52,7 @@ Public Class SolveTests
         CType(t.Extension, HYSYS.ExtnUnitOperation).Execute(False)
         Assert.Equal(40, t.Stream("S2").MolarFlow.GetValue("kgmole/h"), 6)
         Assert.Equal("XT-100: " & CALCULATE_FAILED & " The feed's temperature, pressure or flow is not known", t.SimCase.TraceLines.Last())
-        Assert.StartsWith("slError: " & CALCULATE_FAILED, Status(t))
+        Assert.StartsWith("slError: " & CALCULATE_FAILED, t.Status())
     End Sub
 
     <Fact>
@@ -68,7 +62,7 @@ Public Class SolveTests
         t.Extension.Connect("Outlet", "Material", "Product1", "S2")
         CType(t.Extension, HYSYS.ExtnUnitOperation).Execute(False)
         Assert.False(t.Stream("S2").MolarFlow.IsKnown)
-        Assert.StartsWith("slMissingInformation: Port Product2 is not connected", Status(t))
+        Assert.StartsWith("slMissingInformation: Port Product2 is not connected", t.Status())
         Assert.Contains("port Product2 is not connected", t.SimCase.TraceLines.Last())
     End Sub
 End Class

@@ -51,6 +51,15 @@ Friend Class TestCase
         Return CType(Unit.parameters, CAPEOPEN.ICapeCollection).Item(name)
     End Function
 
+    ''' <summary>
+    ''' What the extension tells the host in StatusQuery, as "level: text | level: text".
+    ''' </summary>
+    Public Function Status() As String
+        Dim s As New HYSYS.ObjectStatus
+        CType(Extension, HYSYS.ExtnUnitOperation).StatusQuery(s)
+        Return String.Join(" | ", s.Conditions.Select(Function(c) c.Key.ToString() & ": " & c.Value))
+    End Function
+
     Public Function Stream(ByVal name As String) As HYSYS.ProcessStream
         Return SimCase.Flowsheet.Streams.Item(name)
     End Function

@@ -22,6 +22,7 @@ Namespace ActiveXtender11
     Private Const VAR_ENABLE_LOGICALS As String = "EnableLogicals"
     Private Const VAR_EXPORTED As String = "ArrayExportedVar"
     Private Const VAR_SOLVE As String = "SolveTrigger"
+    Private Const VAR_NOTIFICATION As String = "Notification"
 
     Private m_container As HYSYS.ExtnUnitOperationContainer
     Private m_unit As Unit110Wrapper
@@ -118,10 +119,13 @@ failed:
     End Sub
 
     ''' <summary>
-    ''' A new value of ArrayExportedVar goes into the exported array item.
+    ''' A new value of ArrayExportedVar goes into the exported array item; the text of Notification
+    ''' is a message from the host.
     ''' </summary>
     Public Sub VariableChanged(ByVal Variable As HYSYS.InternalVariableWrapper) Implements HYSYS.ExtnUnitOperation.VariableChanged
         Select Case Variable.Name
+            Case VAR_NOTIFICATION
+                COGents_InterpretNotification(CStr(Variable.Variable.Value), Me)
             Case VAR_EXPORTED
                 If Len(m_varToExport) = 0 Then Exit Sub
                 Dim p As ICapeParameter = getParamByName(m_varToExport)
@@ -243,7 +247,7 @@ failed:
         Return Nothing
     End Function
 
-    Private Function portTypeName(ByVal t As CapePortType) As String
+    Friend Function portTypeName(ByVal t As CapePortType) As String
         Select Case t
             Case CapePortType.CAPE_MATERIAL : Return "Material"
             Case CapePortType.CAPE_ENERGY : Return "Energy"
@@ -326,7 +330,7 @@ failed:
         Next
     End Sub
 
-    Private Function connectedStreamName(ByVal port As ICapeUnitPort) As String
+    Friend Function connectedStreamName(ByVal port As ICapeUnitPort) As String
         For i As Integer = 1 To m_materials.Count()
             If CType(m_materials.Item(i), MaterialClass).CapeMaterialObject Is port.connectedObject Then
                 Return CType(m_materials.Item(i), MaterialClass).name
@@ -412,7 +416,7 @@ failed:
     ''' </summary>
     Private Sub forwardMonitoring(ByVal p As ICapeParameter, ByVal varName As String)
         If m_unit.myMonitoring Is Nothing Then Exit Sub
-        COGents_ForwardMonitoring(p, p.value, m_unit.ComponentName, varName, m_unit.myMonitoring)
+        COGents_ForwardMonitoring(p, (p.value), (m_unit.ComponentName), varName, m_unit.myMonitoring)
     End Sub
 
     Friend Sub GenerateBooleanList(ByRef combo As ComboBox)

@@ -32,7 +32,7 @@ Module COGents
         'sent back by HYSYS
         '*********************************************************************************
         
-        Dim EDFConfig As InternalTextVariable
+        Dim EDFConfig As InternalTextVariable = findVariable(ActX.hContainer, "EDFConfig").Variable
         
         ' "RDATAOnto" needs its own Case. It neither starts with "WDATA" nor equals "RDATA", so
         ' the Else branch would otherwise raise error 100 for it.
@@ -70,6 +70,7 @@ Module COGents
                     ' a second time.
                     ZE_Listener = New CapeMonitoring()
                     ZE_Listener.InitPMEListener()
+                    ActX.capeunit.myMonitoring = ZE_Listener
                 ElseIf msg = "NotifyEnd" Then
                 Else
                     ' Any message not handled above raises error 100 with source "Unit socket".
@@ -82,8 +83,9 @@ Module COGents
 
 
     ''' <summary>
-    ''' Builds "&lt;?xml version='1.0'?&gt;&lt;unit&gt;&lt;ports&gt;&lt;/ports&gt;&lt;/unit&gt;".
-    ''' ports_count() is read once, as the loop bound.
+    ''' Builds "&lt;?xml version='1.0'?&gt;&lt;unit&gt;&lt;ports&gt;...&lt;/ports&gt;&lt;/unit&gt;" with one
+    ''' &lt;port&gt; element a port, carrying the attributes XMLStringToMatrix reads (portName,
+    ''' direction, portType, nameOfFluid). ports_count() is read once, as the loop bound.
     ''' </summary>
     Private Function WDATA(ByRef ActX As ActiveXtension, Optional ByRef portName As String = "") As String
         '*********************************************************************************
@@ -96,7 +98,12 @@ Module COGents
         '***************
         WDATA = WDATA & "<ports>"
         Dim i As Integer
+        Dim port As Object
         For i = 1 To ActX.ports_count()
+            port = CType(ActX.capeunit.ports, ICapeCollection).Item(i)
+            WDATA = WDATA & "<port portName='" & System.Security.SecurityElement.Escape(getCOIdName(port)) & _
+                "' direction='" & portDirectionName(port.direction) & "' portType='" & ActX.portTypeName(port.portType) & _
+                "' nameOfFluid='" & System.Security.SecurityElement.Escape(ActX.connectedStreamName(port)) & "'/>"
         Next
         WDATA = WDATA & "</ports>"
         WDATA = WDATA & "</unit>"
