@@ -23,6 +23,8 @@ Namespace ActiveXtender11
     Private Const VAR_EXPORTED As String = "ArrayExportedVar"
     Private Const VAR_SOLVE As String = "SolveTrigger"
     Private Const VAR_NOTIFICATION As String = "Notification"
+    Private Const VAR_SAVED_PORTS As String = "SavedPorts"
+    Private Const VAR_SAVED_PARAMETERS As String = "SavedParameters"
 
     Private m_container As HYSYS.ExtnUnitOperationContainer
     Private m_unit As Unit110Wrapper
@@ -44,7 +46,35 @@ Namespace ActiveXtender11
         m_unit = New Unit110Wrapper
         m_unit.setUnit(CreateObject(extensionProgID.Value), COIdentifiers.COVersions.COV110)
         m_unit.wrapInitialize()
-        If Not IsRecalling Then PutDefaultName(m_container, EXTENSION_CODE)
+        If IsRecalling Then
+            recall()
+        Else
+            PutDefaultName(m_container, EXTENSION_CODE)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sets the stored parameter values back and connects the stored streams again, as the forms
+    ''' do; a stream no longer in the flowsheet leaves its port open.
+    ''' </summary>
+    Private Sub recall()
+        Dim parts As String()
+        For Each line As String In Split(CStr(findVariable(m_container, VAR_SAVED_PARAMETERS).Variable.Value), vbLf)
+            parts = Split(line, vbTab)
+            If UBound(parts) <> 1 Then Continue For
+            If CType(getParamByName(parts(0)).Specification, ICapeParameterSpec).Type = CapeParamType.CAPE_ARRAY Then
+                PutVectorVariableValues(parts(0), Split(parts(1), ";"))
+            Else
+                PutVariableValue(parts(0), parts(1))
+            End If
+        Next
+        Dim port As ICapeUnitPort
+        For Each line As String In Split(CStr(findVariable(m_container, VAR_SAVED_PORTS).Variable.Value), vbLf)
+            parts = Split(line, vbTab)
+            If UBound(parts) <> 1 Then Continue For
+            port = getPort(parts(0))
+            Connect(portDirectionName(port.direction), portTypeName(port.portType), parts(0), parts(1))
+        Next
     End Sub
 
     ''' <summary>
@@ -141,7 +171,29 @@ failed:
         Return True
     End Function
 
+    ''' <summary>
+    ''' Stores each port's connected stream and each input parameter's value in the container, one
+    ''' a line: name, tab, stream or value (the items of an array separated by semicolons).
+    ''' </summary>
     Public Sub Save() Implements HYSYS.ExtnUnitOperation.Save
+        Dim lines As String = ""
+        Dim ports As ICapeCollection = m_unit.ports
+        For i As Integer = 1 To ports.Count()
+            If CType(ports.Item(i), ICapeUnitPort).connectedObject IsNot Nothing Then
+                lines = lines & getCOIdName(ports.Item(i)) & vbTab & connectedStreamName(ports.Item(i)) & vbLf
+            End If
+        Next
+        setHyVar(m_container, VAR_SAVED_PORTS, lines)
+        lines = ""
+        Dim params As ICapeCollection = m_unit.parameters
+        Dim p As ICapeParameter
+        For i As Integer = 1 To params.Count()
+            p = params.Item(i)
+            If p.Mode <> CapeParamMode.CAPE_OUTPUT Then
+                lines = lines & getCOIdName(p) & vbTab & variantToStrAlways((p.value), ";", True) & vbLf
+            End If
+        Next
+        setHyVar(m_container, VAR_SAVED_PARAMETERS, lines)
     End Sub
 
     Public Sub View() Implements HYSYS.ExtnUnitOperation.View
