@@ -10,14 +10,6 @@ Public Class NotificationTests
         t.Container.FindVariable("Notification").Variable.Value = message
     End Sub
 
-    Private Shared Function Connected() As TestCase
-        Dim t As New TestCase()
-        t.Extension.Connect("Inlet", "Material", "Feed", "Feed")
-        t.Extension.Connect("Outlet", "Material", "Product1", "S2")
-        t.Extension.Connect("Outlet", "Material", "Product2", "S3")
-        Return t
-    End Function
-
     <Fact>
     Public Sub RDATARevalidatesTheUnit()
         Dim t As New TestCase()
@@ -29,7 +21,8 @@ Public Class NotificationTests
 
     <Fact>
     Public Sub DisconnectPortLeavesEveryPortUnconnected()
-        Dim t As TestCase = Connected()
+        Dim t As New TestCase()
+        t.ConnectAll()
         Notify(t, "DisconnectPort")
         Assert.Null(t.Port("Feed").connectedObject)
         Assert.Null(t.Port("Product1").connectedObject)
@@ -54,7 +47,8 @@ Public Class NotificationTests
         Dim agent As New PMEinterfaces.Agent
         agent.Start()
         Try
-            Dim t As TestCase = Connected()
+            Dim t As New TestCase()
+        t.ConnectAll()
             Notify(t, "Notify")
             CType(t.Extension, HYSYS.ExtnUnitOperation).Execute(False)
             t.Extension.PutVariableValue("PressureDrop", "5000")

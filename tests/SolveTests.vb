@@ -8,9 +8,7 @@ Public Class SolveTests
     ''' </summary>
     Private Shared Function Configured(ByVal ParamArray fractions As String()) As TestCase
         Dim t As New TestCase()
-        t.Extension.Connect("Inlet", "Material", "Feed", "Feed")
-        t.Extension.Connect("Outlet", "Material", "Product1", "S2")
-        t.Extension.Connect("Outlet", "Material", "Product2", "S3")
+        t.ConnectAll()
         t.Extension.PutVariableValue("PressureDrop", "5000")
         t.Extension.PutVectorVariableValues("SplitFractions", fractions)
         Return t

@@ -24,6 +24,15 @@ Friend Class TestCase
         Extension = AddExtension(Container, False)
     End Sub
 
+    ''' <summary>
+    ''' Feed, S2 and S3 on the ports Feed, Product1 and Product2, through the member the form uses.
+    ''' </summary>
+    Public Sub ConnectAll()
+        Extension.Connect("Inlet", "Material", "Feed", "Feed")
+        Extension.Connect("Outlet", "Material", "Product1", "S2")
+        Extension.Connect("Outlet", "Material", "Product2", "S3")
+    End Sub
+
     Public Function NewContainer() As HYSYS.ExtnUnitOperationContainer
         Dim c As New HYSYS.ExtnUnitOperationContainer(SimCase.Flowsheet, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ActiveXtender11.EDF"))
         c.FindVariable("extensionProgID").Variable.Value = "CapeSample.Splitter"

@@ -5,17 +5,10 @@ Imports ActiveXtender11
 ''' The unit's own editor, its reports, its name and description, through the configuration form.
 ''' </summary>
 Public Class UnitTests
-    Private Shared Function Connected() As TestCase
-        Dim t As New TestCase()
-        t.Extension.Connect("Inlet", "Material", "Feed", "Feed")
-        t.Extension.Connect("Outlet", "Material", "Product1", "S2")
-        t.Extension.Connect("Outlet", "Material", "Product2", "S3")
-        Return t
-    End Function
-
     <Fact>
     Public Sub TheUnitsEditorLeadsToRefreshedGridsAndASolve()
-        Dim t As TestCase = Connected()
+        Dim t As New TestCase()
+        t.ConnectAll()
         t.WithView(Sub(frm)
                        t.Param("PressureDrop").value = 5000
                        frm.cmdViewUOInterface.PerformClick()
@@ -27,7 +20,8 @@ Public Class UnitTests
 
     <Fact>
     Public Sub TheReportListShowsTheUnitsReportWithTheCalculatedFlows()
-        Dim t As TestCase = Connected()
+        Dim t As New TestCase()
+        t.ConnectAll()
         CType(t.Extension, HYSYS.ExtnUnitOperation).Execute(False)
         t.WithView(Sub(frm)
                        Assert.Equal({"Summary"}, frm.cboUnitReports.Items.Cast(Of String)().ToArray())

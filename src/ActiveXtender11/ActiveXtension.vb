@@ -291,12 +291,18 @@ failed:
         Return CType(m_unit.ports, ICapeCollection).Count()
     End Function
 
-    Private Function getPort(ByVal portName As String) As ICapeUnitPort
-        Dim ports As ICapeCollection = m_unit.ports
-        For i As Integer = 1 To ports.Count()
-            If getCOIdName(ports.Item(i)) = portName Then Return ports.Item(i)
+    ''' <summary>
+    ''' The item of the unit's collection (ports or parameters) of that name, or Nothing.
+    ''' </summary>
+    Private Function itemNamed(ByVal collection As ICapeCollection, ByVal name As String) As Object
+        For i As Integer = 1 To collection.Count()
+            If getCOIdName(collection.Item(i)) = name Then Return collection.Item(i)
         Next
         Return Nothing
+    End Function
+
+    Private Function getPort(ByVal portName As String) As ICapeUnitPort
+        Return itemNamed(m_unit.ports, portName)
     End Function
 
     Friend Function portTypeName(ByVal t As CapePortType) As String
@@ -392,11 +398,7 @@ failed:
     End Function
 
     Friend Function getParamByName(ByRef name As String) As ICapeParameter
-        Dim params As ICapeCollection = m_unit.parameters
-        For i As Integer = 1 To params.Count()
-            If getCOIdName(params.Item(i)) = name Then Return params.Item(i)
-        Next
-        Return Nothing
+        Return itemNamed(m_unit.parameters, name)
     End Function
 
     ''' <summary>
