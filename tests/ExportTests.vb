@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports Xunit
 Imports ActiveXtender11
 
@@ -6,12 +7,16 @@ Imports ActiveXtender11
 ''' 3.0 (the test case's host has build number 0).
 ''' </summary>
 Public Class ExportTests
+    ''' <summary>
+    ''' Double-clicks the name of the second fraction in frmVectors with nothing selected there, as
+    ''' Mono's grid is after a value was entered.
+    ''' </summary>
     Private Shared Sub DoubleClickSecondFraction(ByVal frm As frmConfigureUnit)
         frm.SSTab1.SelectedIndex = 1
         TestCase.ClickCell(frm.fgVariables, 4, 5)
         TestCase.WhenShown(Of frmVectors)(Sub(vec)
-                                              TestCase.ClickCell(vec.fgValues, 1, 3)
-                                              TestCase.Raise(vec.fgValues, "OnDoubleClick", EventArgs.Empty)
+                                              vec.fgValues.ClearSelection()
+                                              TestCase.Raise(vec.fgValues, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 1))
                                           End Sub)
         TestCase.Raise(frm.fgVariables, "OnDoubleClick", EventArgs.Empty)
     End Sub
@@ -31,16 +36,18 @@ Public Class ExportTests
     <Fact>
     Public Sub AnExportedItemIsSeenAndSetByTheHost()
         Dim t As New TestCase()
+        t.Extension.PutVectorVariableValues("SplitFractions", New String() {"0.3", "0.7"})
         t.WithView(Sub(frm)
                        TestCase.Raise(frm.chkAdjust, "OnClick", EventArgs.Empty)
                        DoubleClickSecondFraction(frm)
                        Assert.Equal({"SplitFractions_1"}, TestCase.Column(frm.fgAdjustable, 0))
                        Assert.Equal({"ArrayExportedVar"}, TestCase.Column(frm.fgAdjustable, 1))
                    End Sub)
+        Assert.Equal(1, t.Extension.ExportedIndex)
         Dim exported As HYSYS.InternalRealVariable = t.Container.FindVariable("ArrayExportedVar").Variable
-        Assert.Equal(0.5, exported.Value)
-        exported.Value = 0.7
-        Assert.Equal(New Double() {0.5, 0.7}, t.Param("SplitFractions").value)
+        Assert.Equal(0.7, exported.Value)
+        exported.Value = 0.6
+        Assert.Equal(New Double() {0.3, 0.6}, t.Param("SplitFractions").value)
     End Sub
 
     <Fact>

@@ -403,9 +403,11 @@ errProg:
 
     End Sub
 
-    Private Sub fgValues_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles fgValues.DoubleClick
+    Private Sub fgValues_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DataGridViewCellEventArgs) Handles fgValues.CellDoubleClick
         Dim varExp As String
         varExp = "ArrayExportedVar"
+        ' A double click on a header exports nothing.
+        If eventArgs.RowIndex < 0 Then Exit Sub
         ' Export needs logicals enabled and real items; otherwise the export label is hidden.
         If parent_Renamed.EnableLogicals.Value = 0 Then
             lblAdjustFactor.Visible = False
@@ -420,9 +422,8 @@ errProg:
         End If
 
         lblAdjustFactor.Visible = True
-        ' ExportedIndex is the 0-based row of the first selected cell, or 0 when nothing is
-        ' selected.
-        parent_Renamed.ExportedIndex = IIf(fgValues.SelectedCells.Count > 0, fgValues.SelectedCells.Item(0).RowIndex, 0)
+        ' ExportedIndex is the 0-based row that was double-clicked, whatever the grid's selection.
+        parent_Renamed.ExportedIndex = eventArgs.RowIndex
 
         lblAdjustFactor.Text = "Variable " & getTextFromGrid(fgValues, parent_Renamed.ExportedIndex, 0) & " has been assigned succesfully to " & varExp
 
