@@ -25,6 +25,7 @@ Namespace ActiveXtender11
     Private Const VAR_NOTIFICATION As String = "Notification"
     Private Const VAR_SAVED_PORTS As String = "SavedPorts"
     Private Const VAR_SAVED_PARAMETERS As String = "SavedParameters"
+    Private Const VAR_SAVED_IDENTIFICATION As String = "SavedIdentification"
 
     Private m_container As HYSYS.ExtnUnitOperationContainer
     Private m_unit As Unit110Wrapper
@@ -54,11 +55,13 @@ Namespace ActiveXtender11
     End Sub
 
     ''' <summary>
-    ''' Sets the stored parameter values back and connects the stored streams again, as the forms
-    ''' do; a stream no longer in the flowsheet leaves its port open.
+    ''' Sets the stored name and description back first, then the stored parameter values, and
+    ''' connects the stored streams again, as the forms do; a stream no longer in the flowsheet
+    ''' leaves its port open.
     ''' </summary>
     Private Sub recall()
-        Dim parts As String()
+        Dim parts As String() = Split(CStr(findVariable(m_container, VAR_SAVED_IDENTIFICATION).Variable.Value), vbTab, 2)
+        If UBound(parts) = 1 Then setIdentification(parts(0), parts(1))
         For Each line As String In Split(CStr(findVariable(m_container, VAR_SAVED_PARAMETERS).Variable.Value), vbLf)
             parts = Split(line, vbTab)
             If UBound(parts) <> 1 Then Continue For
@@ -173,7 +176,8 @@ failed:
 
     ''' <summary>
     ''' Stores each port's connected stream and each input parameter's value in the container, one
-    ''' a line: name, tab, stream or value (the items of an array separated by semicolons).
+    ''' a line: name, tab, stream or value (the items of an array separated by semicolons); and the
+    ''' unit's name, tab, description.
     ''' </summary>
     Public Sub Save() Implements HYSYS.ExtnUnitOperation.Save
         Dim lines As String = ""
@@ -194,6 +198,7 @@ failed:
             End If
         Next
         setHyVar(m_container, VAR_SAVED_PARAMETERS, lines)
+        setHyVar(m_container, VAR_SAVED_IDENTIFICATION, m_unit.ComponentName & vbTab & m_unit.ComponentDescription)
     End Sub
 
     Public Sub View() Implements HYSYS.ExtnUnitOperation.View
