@@ -561,9 +561,14 @@ Public Class Streams
         End Get
     End Property
 
+    ''' <summary>
+    ''' A name that is no stream raises, as the host's collections do.
+    ''' </summary>
     Public ReadOnly Property Item(ByVal name As String) As ProcessStream
         Get
-            Return m_streams.Find(Function(s) s.Name = name)
+            Dim found As ProcessStream = m_streams.Find(Function(s) s.Name = name)
+            If found Is Nothing Then Throw New ArgumentException("No item " & name)
+            Return found
         End Get
     End Property
 End Class

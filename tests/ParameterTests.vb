@@ -26,6 +26,19 @@ Public Class ParameterTests
     End Sub
 
     <Fact>
+    Public Sub CutTakesTheCurrentCellWhenMoreCellsAreSelected()
+        Dim t As New TestCase()
+        t.WithView(Sub(frm)
+                       frm.SSTab1.SelectedIndex = 1
+                       TestCase.ClickCell(frm.fgVariables, 1, 5)
+                       frm.fgVariables.Rows(0).Cells(5).Selected = True
+                       TestCase.Raise(frm.fgVariables, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.X))
+                       Assert.Equal("3", My.Computer.Clipboard.GetText())
+                       Assert.Equal({"0", ""}, TestCase.Column(frm.fgVariables, 5).Take(2))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AValueOutOfBoundsLeavesTheUnitInvalidAndTheTraceRed()
         Dim t As New TestCase()
         t.WithView(Sub(frm)

@@ -61,6 +61,31 @@ Public Class VectorTests
     End Sub
 
     <Fact>
+    Public Sub TextThatIsNoNumberIsRefusedForARealItem()
+        Dim t As New TestCase()
+        WithSplitFractions(t, Sub(vec)
+                                  SetItem(vec, 0, "abc")
+                                  Assert.Equal("", vec.cboEntries.Text)
+                                  Assert.DoesNotContain("abc", vec.txtTrace.Text)
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub APastedItemThatIsNoNumberKeepsTheDialogOnExit()
+        Dim t As New TestCase()
+        WithSplitFractions(t, Sub(vec)
+                                  My.Computer.Clipboard.SetText("abc")
+                                  TestCase.ClickCell(vec.fgValues, 0, 3)
+                                  TestCase.Raise(vec.fgValues, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
+                                  Assert.Equal("abc", TestCase.Column(vec.fgValues, 3)(0))
+                                  TestCase.AnswerMessageBox("No")
+                                  vec.cmdExit.PerformClick()
+                                  Assert.True(vec.Visible)
+                                  TestCase.AnswerMessageBox("Yes")
+                              End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AppendAndRemoveChangeTheRows()
         Dim t As New TestCase()
         WithSplitFractions(t, Sub(vec)

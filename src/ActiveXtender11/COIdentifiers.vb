@@ -925,8 +925,8 @@ propQualifToStr_Err:
             matobj.GetTPFraction(phase, t, p, res)
 
             ' One GetTPFraction call fills temperature, pressure and the overall fractions; the
-            ' property name only picks which of them is returned. Any other property asked for at
-            ' Overall returns Nothing.
+            ' property name only picks which of them is returned. Total flow is read as an overall
+            ' property. Any other property asked for at Overall returns Nothing.
             Select Case CapeId(property_Renamed)
                 Case CapeId(PpTEMPERATURE)
                     opVar = t
@@ -944,6 +944,10 @@ propQualifToStr_Err:
                     safeGetProp = vTot
                     Exit Function
                 Case CapeId(PpFRACTION)
+                    safeGetProp = res
+                    Exit Function
+                Case CapeId(PpTOTALFLOW)
+                    matobj.GetOverallProp(property_Renamed, basis, res)
                     safeGetProp = res
                     Exit Function
             End Select

@@ -229,9 +229,8 @@ Class COProperty
                                       lb, _
                                       ub) Then
                     checkValues = False
-                End If
 
-                If VarType(values) = VariantType.Array + VariantType.Double Then
+                ElseIf VarType(values) = VariantType.Array + VariantType.Double Then
                     checkValues = (LBound(values) = lb) And (UBound(values) = ub)
                 Else
                     checkValues = False
@@ -358,8 +357,8 @@ Class COProperty
 
     ''' <summary>
     ''' Picks the mole factors only when the basis is exactly "mole"; any other basis, including an
-    ''' empty one, uses the mass factors. Phase fraction then overrides mult and Add, so the stored
-    ''' factors never apply to it.
+    ''' empty one, uses the mass factors. Phase fraction then overrides mult and Add for a solved
+    ''' flash and for the phases named below; Liquid and Vapor otherwise keep the stored 1 and 0.
     ''' </summary>
     Private Function setMultAdd(ByRef mult As Double, _
                                 ByRef Add As Double, _
@@ -382,9 +381,10 @@ Class COProperty
         If sameId(q.PropNames, "phaseFraction") Then
             If q.isSetting Then
 
-                ' Setting Liquid or Liquid2 maps through CO = 1 - HY. Setting Overall maps to the
-                ' constant 1, so CO2HY returns 0 whatever is sent. Setting Solid maps to 0.
-                If sameId(q.phases, "Liquid") Or sameId(q.phases, "Liquid2") Then
+                ' Setting Liquid2, which is written to the vapour fraction, maps through CO = 1 - HY.
+                ' Setting Overall maps to the constant 1, so CO2HY returns 0 whatever is sent.
+                ' Setting Solid maps to 0.
+                If sameId(q.phases, "Liquid2") Then
                     mult = -1
                     Add = 1
                 ElseIf sameId(q.phases, "Solid") Then
@@ -401,7 +401,7 @@ Class COProperty
 
             Else
 
-                If sameId(q.phases, "Liquid") Or sameId(q.phases, "Liquid2") Then
+                If sameId(q.phases, "Liquid2") Then
                     mult = -1
                     Add = 1
                 End If
@@ -921,8 +921,8 @@ L0:
                 Else
                     'get mass quantities
                     getValueSpecialProps = _
-                        phase.MolarEnthalpy.getValue("J/kg") - _
-                        temp * phase.MolarEntropy.getValue("J/kg-K")
+                        phase.MassEnthalpy.getValue("J/kg") - _
+                        temp * phase.MassEntropy.getValue("J/kg-K")
                 End If
 
             Case CapeId("energy")

@@ -46,7 +46,8 @@ Module FormUtils
     End Sub
 
     Private Sub EditDelete(ByRef grid As DataGridView)
-        putTextToSelectedCell(grid, String.Empty)
+        ' The cell that EditCopy copied, so a cut empties what it put on the clipboard.
+        If Not grid.CurrentCell Is Nothing Then grid.CurrentCell.Value = String.Empty
     End Sub
 
     ''' <summary>

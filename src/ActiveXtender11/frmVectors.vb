@@ -83,8 +83,8 @@ errHandler:
         ' OLE colours are BGR, so &HFF is red.
         txtTrace.BackColor = ColorTranslator.FromOle(&HFF)
         txtTrace.Text = Err.Description
-        ' After an error the function returns an empty string, so callers see no message and the
-        ' error text appears only in the trace box.
+        ' After an error the function returns its text, so callers see the values as not valid.
+        readAndValidate = Err.Description
         Err.Description = vbNullString
 
     End Function
@@ -346,7 +346,7 @@ errHandler:
         If cboEntriesKeyPressed = 13 Or cboEntriesKeyPressed = 0 Then
             Dim vp As Object
             Dim msg As String
-            Select Case DirectCast(m_param.Specification, ICapeParameterSpec).Type
+            Select Case CType(DirectCast(m_param.Specification, ICapeArrayParameterSpec).ItemsSpecifications(0), ICapeParameterSpec).Type
                 Case CapeParamType.CAPE_REAL, CapeParamType.CAPE_INT
                     If Not IsNumeric(cboEntries.Text) Then
                         cboEntries.Text = vbNullString

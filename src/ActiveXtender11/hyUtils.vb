@@ -660,13 +660,13 @@ Public Function getHyVar(ByRef hycontainer As HYSYS.ExtnUnitOperationContainer, 
 	If Len(unit) = 0 Then
 		unit = getUnitFromHyVar(var, False)
 	End If
-	' Read here only to test whether the value is an array or Nothing, which decides between
+	' Read here to test whether the value is an array or Nothing, which decides between
 	' GetValues and getValue.
-	getHyVar = hyvar.Variable
+	If TypeOf var Is HYSYS.InternalRealFlexVariable Then getHyVar = CObj(var).Values Else getHyVar = CObj(var).Value
 
 	
-    ' With no unit, the variable object itself is returned unconverted.
-    If Len(unit) = 0 Then Return var 'the value is already converted
+    ' With no unit, the value is returned unconverted.
+    If Len(unit) = 0 Then Return getHyVar 'the value is already converted
     If isArray_Renamed(getHyVar) Or IsNothing(getHyVar) Then
         Return CObj(var).GetValues(unit)
     Else
@@ -687,7 +687,7 @@ Public Function addOptimizerBackdoorPreffix(ByRef suffix As String) As String
 End Function
 Public Function OptimizerStatus(ByRef sc As HYSYS.SimulationCase) As Double
 	Dim bdsc As HYSYS.BackDoor = sc
-	OptimizerStatus = bdsc.item(addOptimizerBackdoorPreffix(":Index.301")).Variable
+	OptimizerStatus = bdsc.item(addOptimizerBackdoorPreffix(":Index.301")).Variable.Value
 End Function
 ''' <summary>
 ''' statusCol is an output: 0 for failed or out of bounds, 1 for an optimum found or ready, and 7
@@ -816,10 +816,10 @@ Public Function testDisconnectInColumn(ByRef op As HYSYS._IOperation, ByVal dir_
 	Dim inconProds As HYSYS.InterFlowsheetConnections
 	inconProds = colOp.ProductConnections
 	nastyness = inconProds
-	nastyness = Nothing
 	inconProds.Remove(0)
 	' hysys claims it is an interconnection ("stream") when is attached at a port (bug in hysys 2.3)
 	CObj(nastyness).Remove(0)
+	nastyness = Nothing
 	
 	Dim CFs As HYSYS.ColumnFlowsheet = colOp.ColumnFlowsheet
 	' all this is needed to remove first and last feed and products...which were
@@ -848,6 +848,8 @@ Public Function testDisconnectInColumn(ByRef op As HYSYS._IOperation, ByVal dir_
 	If Not CFs Is Nothing Then
 		attch = findStreamInList(CFs.FeedStreams, streamName, indx)
 	End If
+	indexWithinAttachment = indx
+	testDisconnectInColumn = attch
 End Function
 
 ' OPERATION POSSIBILITIES:
@@ -988,7 +990,7 @@ nextiteration:
         newStream = HYSYSfindStream(op.Flowsheet, newStreamName)
     End If
 
-    If intlObjFlVar Is Nothing Then
+    If TypeOf arrValues Is HYSYS.InternalObjectVariable Then
         intlObjVar.Object = newStream
     Else
         ' Only the matched position changes; the whole array is then written back through Objects.
@@ -1042,7 +1044,7 @@ Public Function HYSYSreplaceAttachedStream(ByRef op As HYSYS._IOperation, ByRef 
 	attachedAtLeastOnePort = False 'default value
 	On Error Resume Next ' helpful if setting False to a property doesn't work
 	' Column operations and operations of type fractop go through the backdoor ports. Every other
-	' operation is checked port by port below.
+	' operation is checked port by port below, and each port holding the stream gets OutValue.
 	If TypeOf op Is HYSYS.ColumnOp Or sameString(op.TypeName, "fractop") Then
 		HYSYSreplaceAttachedStream = HYSYSreplaceAttachedStreamSpecial(op, currentStreamName, newStreamName)
 	Else
@@ -1054,39 +1056,49 @@ Public Function HYSYSreplaceAttachedStream(ByRef op As HYSYS._IOperation, ByRef 
 		'	but when an stream that was not connected are set to nothing an
 		'	variant error (13) is rised.
 		If Not portIsAttachedTo(CObj(op).FeedStream, currentStreamName) Then GoTo cont_Product
+		CObj(op).FeedStream = OutValue
 		attachedAtLeastOnePort = True
 cont_Product: 
 		' that error is solved catching the error here
 		If Not portIsAttachedTo(CObj(op).VapourProduct, currentStreamName) Then GoTo cont_otherProduct
+		CObj(op).VapourProduct = OutValue
 		attachedAtLeastOnePort = True
 cont_otherProduct: 
 		If Not portIsAttachedTo(CObj(op).LiquidProduct, currentStreamName) Then GoTo cont_Feed
+		CObj(op).LiquidProduct = OutValue
 		attachedAtLeastOnePort = True
 cont_Feed: 
 		If Not portIsAttachedTo(CObj(op).ProductStream, currentStreamName) Then GoTo cont_Optional1
+		CObj(op).ProductStream = OutValue
 		attachedAtLeastOnePort = True
 
 cont_Optional1:
         If Not portIsAttachedTo(CObj(op).FeedStream, currentStreamName) Then GoTo cont_Optional2
+        CObj(op).FeedStream = OutValue
         attachedAtLeastOnePort = True
 
 cont_Optional2:
         If Not portIsAttachedTo(CObj(op).LightFeedstream, currentStreamName) Then GoTo cont_Optional3
+        CObj(op).LightFeedstream = OutValue
         attachedAtLeastOnePort = True
 
 cont_Optional3:
         If Not portIsAttachedTo(CObj(op).LiquidFeedStream, currentStreamName) Then GoTo cont_Optional4
+        CObj(op).LiquidFeedStream = OutValue
         attachedAtLeastOnePort = True
 cont_Optional4:
         If Not portIsAttachedTo(CObj(op).VapourFeedStream, currentStreamName) Then GoTo cont_Optional5
+        CObj(op).VapourFeedStream = OutValue
         attachedAtLeastOnePort = True
 
 cont_Optional5:
         If Not portIsAttachedTo(CObj(op).SolidProductStream, currentStreamName) Then GoTo cont_Optional6
+        CObj(op).SolidProductStream = OutValue
         attachedAtLeastOnePort = True
 
 cont_Optional6:
         If Not portIsAttachedTo(CObj(op).VapourStream, currentStreamName) Then GoTo cont_end
+        CObj(op).VapourStream = OutValue
         attachedAtLeastOnePort = True
 
 cont_end:
@@ -1136,11 +1148,13 @@ End Function
 ''' </summary>
 Public Function HYSYSfindFromOps(ByRef op As HYSYS._IOperation, ByRef dir_Renamed As HYSYSportDirection, ByRef OpTypename As String) As HYSYS._IOperation
 	Dim q As New Collection
+	Dim seen As New Collection
     Dim n As Integer = 1
     Dim o As HYSYS._IOperation
 	Dim s As HYSYS.ProcessStream
     On Error GoTo catchError
     q.Add(op)
+    seen.Add(op, op.name)
     While q.Count > 0
         o = q(n)
         If sameString(o.TypeName, OpTypename) Then Return o
@@ -1148,7 +1162,8 @@ Public Function HYSYSfindFromOps(ByRef op As HYSYS._IOperation, ByRef dir_Rename
 		' read for every operation visited.
 		For Each s In CType(IIf(dir_Renamed = HYSYSportDirection.hpdFeed, o.AttachedFeeds, o.AttachedProducts), HYSYS.FixedAttachments)
 			For Each o In CType(IIf(dir_Renamed = HYSYSportDirection.hpdFeed, s.UpstreamOpers, s.DownstreamOpers), HYSYS.FixedAttachments)
-				q.Add(o)
+				' An operation met before, through a recycle, is not queued again.
+				If Not seen.Contains(o.name) Then seen.Add(o, o.name) : q.Add(o)
 			Next o
 		Next s
         ' The head of the queue is always item 1, and it is removed only after its neighbours are
@@ -1185,8 +1200,8 @@ Public Function HYSYSgetColumnStream(ByRef Col As HYSYS.ColumnOp, ByRef dir_Rena
 		' map through the product connections to the external stream in the parent flowsheet.
 		If fa.Count > 0 Then
 			HYSYSgetColumnStream = fa.Item(0)
+			HYSYSgetColumnStream = conns.Item(HYSYSgetColumnStream.name).ExternalStream
 		End If
-		HYSYSgetColumnStream = conns.Item(HYSYSgetColumnStream.name).ExternalStream
 		Exit Function
 	End If
 

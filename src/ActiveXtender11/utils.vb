@@ -586,10 +586,10 @@ er:
                 equalDoubleArrays = True
                 Dim vv2 As Object
                 Dim indx As Short
-                vv2 = v2
-                ' Scales v2 so that its sum matches v1's. v1 = (1, 2, 3) sums to 6 and v2 = (2, 4,
-                ' 6) to 12, so v2 becomes (1, 2, 3) and the arrays compare equal. A zero sum in v2
-                ' gives infinities or NaN.
+                vv2 = v2.Clone()
+                ' Scales a copy of v2 so that its sum matches v1's. v1 = (1, 2, 3) sums to 6 and v2 =
+                ' (2, 4, 6) to 12, so the copy becomes (1, 2, 3) and the arrays compare equal. A zero
+                ' sum in v2 gives infinities or NaN.
                 If normalize Then
                     Dim norm1 As Double
                     Dim norm2 As Double
@@ -625,7 +625,7 @@ er:
     ''' </devdoc>
     Public Function CalcRelError(ByVal reference As Double, ByVal newVal As Double) As Double
         If reference = 0 Then
-            CalcRelError = newVal
+            CalcRelError = Math.Abs(newVal)
         Else
             CalcRelError = Math.Abs((newVal - reference) / reference)
         End If
@@ -715,6 +715,7 @@ er:
         ' of returning -1.
         On Error GoTo 0
 
+        findPosition = -1
         For indx = lbnd To ubnd
             If isNothing_Renamed(v(indx)) Or isNothing_Renamed(e) Then
                 isMatching = isNothing_Renamed(v(indx)) And isNothing_Renamed(e)
@@ -871,7 +872,7 @@ er:
 
         Dim ret As Object
         Dim [var] As VariantType
-        [var] = getVarType(matrix2D)
+        [var] = getVarType(matrix2D) - VariantType.Array
         v = createArray([var], CShort(UBound(matrix2D, 1) - LBound(matrix2D, 1) + 1))
         For i = LBound(v, 1) To UBound(v, 1)
             v(i) = matrix2D(i, colNumber)
@@ -894,7 +895,7 @@ er:
 
         If VarType(newVal) = VariantType.String Then
             ReDim Preserve [var](ubnd + 1)
-        ElseIf VarType(newVal) = VariantType.Double Then
+        ElseIf VarType(newVal) = VariantType.Double Or VarType(newVal) = VariantType.Integer Or VarType(newVal) = VariantType.Short Or VarType(newVal) = VariantType.Boolean Then
             ReDim Preserve [var](ubnd + 1)
         End If
         For i = ubnd + 1 To pos Step -1
@@ -1048,7 +1049,7 @@ er:
             lngLowerBound = safeLBound(rgArray)
             lngUpperBound = safeUBound(rgArray)
             If Not IsNothing(lngSize) Then
-                If Not (lngLowerBound = 0 And lngUpperBound - lngLowerBound = lngSize - 1 Or lngLowerBound = 1 And lngUpperBound - lngLowerBound = lngSize) Then
+                If Not (lngLowerBound = 0 And lngUpperBound - lngLowerBound = lngSize - 1 Or lngLowerBound = 1 And lngUpperBound - lngLowerBound = lngSize - 1) Then
                     CheckSAFEARRAY = False
                 End If
             Else
