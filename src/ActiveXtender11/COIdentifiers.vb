@@ -1075,6 +1075,8 @@ procerror:
                     ' turns them back into text.
                     t = CAPE_BAD_INT
                 Case VariantType.Object
+                    t = CAPE_BAD_OBJECT
+                Case VariantType.Empty
                     t = CAPE_BAD_EMPTY
                 Case VariantType.Null
                     t = CAPE_BAD_NULL

@@ -56,8 +56,8 @@ Module FormUtils
     Public Sub SetFontCellColor(ByRef arow As Integer, ByRef acol As Integer, ByRef acolor As Color, ByRef grid As DataGridView, Optional ByRef CellColor As Boolean = False)
         On Error GoTo FailSub
         If IsNothing(CellColor) Then CellColor = False
-        ' Nothing happens unless the caller passes True.
-        If Not CellColor Then Exit Sub
+        ' Without the flag the whole row takes the colour; with it only the cell.
+        If Not CellColor Then grid.Rows(arow).DefaultCellStyle.ForeColor = acolor : Exit Sub
 
         Dim acell As DataGridViewCell = grid.Rows(arow).Cells(acol)
         Dim oStyle As New DataGridViewCellStyle

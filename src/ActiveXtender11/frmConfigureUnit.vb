@@ -80,11 +80,11 @@ Partial Friend Class frmConfigureUnit
                 ' the grid's current text, then returns focus to the grid.
                 If SSTab1.SelectedIndex = 0 Then
                     'update cboentries
-                    cboEntries.Text = fgConnections.Text
+                    cboEntries.Text = getTextFromGrid(fgConnections, rowfgConnections, colfgConnections)
                     fgConnections.Focus()
                 ElseIf SSTab1.SelectedIndex = 1 Then
                     'update cboEntries
-                    cboEntries.Text = fgVariables.Text
+                    cboEntries.Text = getTextFromGrid(fgVariables, rowfgVariables, colfgVariables)
                     fgVariables.Focus()
                 Else
                     'should not happen
@@ -93,9 +93,11 @@ Partial Friend Class frmConfigureUnit
 
             Case System.Windows.Forms.Keys.Up
                 KeyCode = 0
+                eventArgs.Handled = True
 
             Case System.Windows.Forms.Keys.Down
                 KeyCode = 0
+                eventArgs.Handled = True
 
         End Select
     End Sub
@@ -427,9 +429,7 @@ bye:
 
     Private Sub fgVariables_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles fgVariablesEntry.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
-        ' Here Shift comes from the Boolean Shift property, so it is -1 or 0 rather than the mask
-        ' built from KeyData in the other handlers.
-        Dim Shift As Short = eventArgs.Shift
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
         Dim handled As Boolean
         If accelerators(Me, KeyCode, Shift) = True Then Exit Sub
 
@@ -631,7 +631,7 @@ Exception:
 
     Private Sub fgConnections_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles fgConnectionsEntry.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.Shift
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
         Dim portname, compName, portDir, matName As String
         If accelerators(Me, KeyCode, Shift) = True Then Exit Sub
         If Not clipboardStroke(fgConnections, eventArgs.KeyCode, eventArgs.Shift, eventArgs.Control) Then
@@ -774,7 +774,7 @@ Exception:
     End Sub
     Private Sub fgAdjustable_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles fgAdjustableEntry.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.Shift
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
         accelerators(Me, KeyCode, Shift)
     End Sub
 

@@ -201,8 +201,9 @@ errHandler:
         Const clrYellow As Integer = &HFFFF ' hex for yellow
 
         Dim hyColor As Integer = clrGreen ' a color for the status message
-        ' Any status other than valid, including not validated, is shown in red.
+        ' Not validated is shown in yellow, any other status than valid in red.
         If m_param.ValStatus <> CapeValidationStatus.CAPE_VALID Then hyColor = clrRed
+        If m_param.ValStatus = CapeValidationStatus.CAPE_NOT_VALIDATED Then hyColor = clrYellow
 
         getHYColor = hyColor
 
@@ -265,9 +266,7 @@ errHandler:
     ''' </summary>
     Private Sub fgValues_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles fgValuesEntry.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
-        ' Here Shift comes from the Boolean Shift property, so it is -1 or 0 rather than the
-        ' modifier mask the other KeyDown handlers pass.
-        Dim Shift As Short = eventArgs.Shift
+        Dim Shift As Short = eventArgs.KeyData \ &H10000
 
         If Not accelerators(Me, KeyCode, Shift) Then
             If Not clipboardStroke(fgValues, eventArgs.KeyCode, eventArgs.Shift, eventArgs.Control) Then

@@ -170,12 +170,12 @@ Module hyUtils
 	End Function
 
 	Public Function HysysTraceError(ByRef simcase As HYSYS.SimulationCase, ByRef pref As String, ByRef msg As String, Optional ByRef appendErrDesc As Object = Nothing) As String
-		On Error GoTo catchError
-		
+		' The pending error is read before On Error, which clears it.
 		Dim errmsg As String
 		If Err.Number Then
 			errmsg = Err.Source & ": " & Err.Number & ": " & Err.Description
 		End If
+		On Error GoTo catchError
 		' msg is ByRef, so an empty message is also replaced in the caller's variable.
 		If Len(msg) = 0 Then
 			msg = "Internal Error"

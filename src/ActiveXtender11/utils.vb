@@ -326,7 +326,7 @@ Module Utils
         FileClose(freeFileNum)
         Exit Sub
 errorHandler:
-        FileClose(1)
+        FileClose(freeFileNum)
         MsgBox("problem writing trace file" + Err.Description)
     End Sub
     ''' <summary>
@@ -1053,7 +1053,7 @@ er:
                     CheckSAFEARRAY = False
                 End If
             Else
-                If Not ((lngLowerBound = 0 Or lngLowerBound = 1) And lngUpperBound >= lngUpperBound) Then
+                If Not ((lngLowerBound = 0 Or lngLowerBound = 1) And lngUpperBound >= lngLowerBound) Then
                     CheckSAFEARRAY = False
                 End If
             End If
@@ -1408,7 +1408,7 @@ er:
         End If
         If Len(separator) = 0 Then
             logTMP("sep zero")
-            extractedStr = Right(s, cursorPos)
+            extractedStr = Mid(s, cursorPos)
             cursorPos = Len(s) + 1
         Else
             logTMP("ok")
