@@ -65,12 +65,12 @@ Module COGents
                     EDF = WDATA(ActX, (EDFConfig.Value)) 'fetch the latest info from X = connect here
                     disconnectPorts(EDF, ActX)
                 ElseIf msg = "Notify" Then
-                    Dim ZE_Listener As CapeMonitoring
+                    Dim listener As CapeMonitoring
                     ' The constructor already attaches to the agent, and InitPMEListener attaches
                     ' a second time.
-                    ZE_Listener = New CapeMonitoring()
-                    ZE_Listener.InitPMEListener()
-                    ActX.capeunit.myMonitoring = ZE_Listener
+                    listener = New CapeMonitoring()
+                    listener.InitPMEListener()
+                    ActX.capeunit.myMonitoring = listener
                 ElseIf msg = "NotifyEnd" Then
                 Else
                     ' Any message not handled above raises error 100 with source "Unit socket".
@@ -129,7 +129,7 @@ Module COGents
         Dim childNodes As IXMLDOMNodeList
         childNodes = doc.documentElement.childNodes
         Dim child As IXMLDOMElement
-        Dim choiceParameter As IXMLDOMElement
+        Dim portElement As IXMLDOMElement
         Dim portsChild As IXMLDOMNodeList
         For Each child In childNodes
             'of the childNodes the <ports> -tag is extracted
@@ -140,17 +140,17 @@ Module COGents
                 ' bound is -1 and the second dimension is empty.
                 ReDim XMLMatrix(0 To PortMatrix_enum.PortMatrixFluidName, 0 To numPorts - 1)
                 i = 0
-                For Each choiceParameter In portsChild
+                For Each portElement In portsChild
                     ' A port without a direction keeps Nothing in its column. i still advances, so
                     ' column i always matches the i-th element.
-                    If IsDBNull(choiceParameter.getAttribute("direction")) = False Then
-                        XMLMatrix(PortMatrix_enum.PortMatrixPortName, i) = CStr(choiceParameter.getAttribute("portName"))
-                        XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = CStr(choiceParameter.getAttribute("direction"))
-                        XMLMatrix(PortMatrix_enum.PortMatrixType, i) = CStr(choiceParameter.getAttribute("portType"))
-                        XMLMatrix(PortMatrix_enum.PortMatrixFluidName, i) = CStr(choiceParameter.getAttribute("nameOfFluid"))
+                    If IsDBNull(portElement.getAttribute("direction")) = False Then
+                        XMLMatrix(PortMatrix_enum.PortMatrixPortName, i) = CStr(portElement.getAttribute("portName"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixDir, i) = CStr(portElement.getAttribute("direction"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixType, i) = CStr(portElement.getAttribute("portType"))
+                        XMLMatrix(PortMatrix_enum.PortMatrixFluidName, i) = CStr(portElement.getAttribute("nameOfFluid"))
                     End If
                     i = i + 1
-                Next choiceParameter
+                Next portElement
             End If
         Next child
     End Sub
@@ -178,11 +178,11 @@ Module COGents
         Dim j As Integer
         'the DOM object is analysed and stored in a matrix
         XMLStringToMatrix((EDFConfig.Value), numOfports, XMLMatrix)
-        Dim noPortsGoodOne As Integer
+        Dim portCount As Integer
         'creation of ports
         For i = 0 To numOfports - 1
             'count how many ports exist already
-            noPortsGoodOne = ActX.ports_count()
+            portCount = ActX.ports_count()
             Dim portExists As Boolean
             ' The comparison is exact and case-sensitive. An empty column holds Nothing, which
             ' equals "" in VB, so portExists becomes False. Any other value keeps the previous
@@ -197,10 +197,10 @@ Module COGents
             End If
 
             If portExists = True Then
-                ' The loop bound is fixed on entry, so reassigning noPortsGoodOne inside the loop
+                ' The loop bound is fixed on entry, so reassigning portCount inside the loop
                 ' does not change the number of passes.
-                For j = 1 To noPortsGoodOne
-                    noPortsGoodOne = ActX.ports_count()
+                For j = 1 To portCount
+                    portCount = ActX.ports_count()
                 Next
             End If
 

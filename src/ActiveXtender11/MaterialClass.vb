@@ -141,7 +141,7 @@ Partial Public Class MaterialClass
         End Get
     End Property
 
-    Private Property ICapeDescription_Description() As String Implements CAPEOPEN.ICapeIdentification.ComponentDescription
+    Private Property ICapeIdentification_ComponentDescription() As String Implements CAPEOPEN.ICapeIdentification.ComponentDescription
         Get
             Return (m_description)
         End Get
@@ -173,38 +173,38 @@ Partial Public Class MaterialClass
             Return CType(m_error, CAPEOPEN.ECapeUser)
         End Get
     End Property
-    Private ReadOnly Property ICapeRoot_name() As String Implements CAPEOPEN.ECapeRoot.name
+    Private ReadOnly Property ECapeRoot_name() As String Implements CAPEOPEN.ECapeRoot.name
         Get
             Return CType(m_error, CAPEOPEN.ECapeRoot).name
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_code() As Integer Implements CAPEOPEN.ECapeUser.code
+    Private ReadOnly Property ECapeUser_code() As Integer Implements CAPEOPEN.ECapeUser.code
         Get
             Return getECapeUser().code
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_description() As String Implements CAPEOPEN.ECapeUser.description
+    Private ReadOnly Property ECapeUser_description() As String Implements CAPEOPEN.ECapeUser.description
 
         Get
             Return getECapeUser().description
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_interfaceName() As String Implements CAPEOPEN.ECapeUser.interfaceName
+    Private ReadOnly Property ECapeUser_interfaceName() As String Implements CAPEOPEN.ECapeUser.interfaceName
         Get
             Return getECapeUser().interfaceName
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_moreInfo() As String Implements CAPEOPEN.ECapeUser.moreInfo
+    Private ReadOnly Property ECapeUser_moreInfo() As String Implements CAPEOPEN.ECapeUser.moreInfo
         Get
             Return getECapeUser().moreInfo
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_operation() As String Implements CAPEOPEN.ECapeUser.operation
+    Private ReadOnly Property ECapeUser_operation() As String Implements CAPEOPEN.ECapeUser.operation
         Get
             Return getECapeUser().operation
         End Get
     End Property
-    Private ReadOnly Property ICapeUser_scope() As String Implements CAPEOPEN.ECapeUser.scope
+    Private ReadOnly Property ECapeUser_scope() As String Implements CAPEOPEN.ECapeUser.scope
         Get
             Return getECapeUser().scope
         End Get
@@ -648,7 +648,7 @@ L1:
         On Error GoTo L0
         Dim phaseRefs() As Object
         Dim HyPhases As Object
-        Dim HyLiquidOffset As String
+        Dim liquidLabel As String
         Dim i As Integer
         If sameId(phaseName, "Overall") Then
             Return fluid
@@ -657,9 +657,9 @@ L1:
         HyPhases = getCOPhaseNames(phaseRefs)
 
         If contains(HyPhases, "Liquid") Then
-            HyLiquidOffset = "Liquid"
+            liquidLabel = "Liquid"
         Else
-            HyLiquidOffset = "Liquid2"
+            liquidLabel = "Liquid2"
         End If
 
         If varLength(HyPhases, Nothing) <= 0 Then
@@ -672,7 +672,7 @@ L1:
                 Return phaseRefs(i)
             End If
             If sameId(phaseName, "VaporLiquid") Then
-                If sameId(HyPhases(i), HyLiquidOffset) Then
+                If sameId(HyPhases(i), liquidLabel) Then
                     Return phaseRefs(i)
                 End If
             ElseIf sameId(phaseName, "LiquidLiquid") Then
@@ -744,14 +744,14 @@ L0:
     ''' runtime errors reach L0.
     ''' </summary>
     Friend Function GetPropCore(ByRef qual As PropQualif) As Object
-        Dim cophase As COProperty
+        Dim coprop As COProperty
         On Error GoTo L0
-        cophase = qual.COproperty_Renamed
+        coprop = qual.COproperty_Renamed
         Dim errString As String
         Dim val_Renamed As Object
         Dim hyphase As hyUtils.HYcallbacks = setHYcallbacks(qual.phases)
-        If cophase.checkPhase(qual, hyphase, m_fluid) Then
-            If cophase.HYvalueIsArray(qual) Then
+        If coprop.checkPhase(qual, hyphase, m_fluid) Then
+            If coprop.HYvalueIsArray(qual) Then
                 val_Renamed = GetPropPM(hyphase, qual)
                 ' VarType(Nothing) is Object, so the subset step is skipped when either the value
                 ' or the compound list is Nothing.
@@ -829,10 +829,10 @@ L0:
     Private Function GetPropPM(ByRef hyphase As hyUtils.HYcallbacks, ByRef q As PropQualif) As Object
         Dim val_Renamed As Object = Nothing
 
-        Dim co_phase As COProperty
-        co_phase = q.COproperty_Renamed
-        val_Renamed = co_phase.getValue(hyphase, q)
-        handleConversions(q, co_phase, val_Renamed, False)  '//can be added to cophase.getvalue
+        Dim coprop As COProperty
+        coprop = q.COproperty_Renamed
+        val_Renamed = coprop.getValue(hyphase, q)
+        handleConversions(q, coprop, val_Renamed, False)  '//can be added to coprop.getvalue
         GetPropPM = val_Renamed
     End Function
 
@@ -1111,10 +1111,10 @@ L0:
 
     Private Sub SetPropPM(ByRef hyphase As hyUtils.HYcallbacks, ByRef q As PropQualif, ByRef CompId As Object, ByRef values As Object)
 
-        Dim co_phase As COProperty
-        co_phase = q.COproperty_Renamed
-        handleConversions(q, co_phase, values, True)
-        co_phase.setValue(hyphase, q, values)
+        Dim coprop As COProperty
+        coprop = q.COproperty_Renamed
+        handleConversions(q, coprop, values, True)
+        coprop.setValue(hyphase, q, values)
     End Sub
     ''' <summary>
     ''' Changes values and q.basis in place, because both are ByRef. The returned value is never

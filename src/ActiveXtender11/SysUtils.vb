@@ -22,28 +22,28 @@ Module SysUtils
 
         Dim loc_Rep As String
         Dim Res As Object = Nothing
-        Dim i32Global As Integer
+        Dim viewCount As Integer
         Dim i As Short
         Dim reg64 As RegistryKey
-        Dim reg32 As RegistryKey
+        Dim baseKey As RegistryKey
 
         ' Number of registry views to try: only the 32-bit view on a 32-bit system, and the 64-bit
         ' view as well on a 64-bit one.
-        i32Global = IIf(Environment.Is64BitOperatingSystem, 2, 1)
+        viewCount = IIf(Environment.Is64BitOperatingSystem, 2, 1)
 
-        reg32 = RegistryKey.OpenBaseKey(hKey, RegistryView.Registry32)
-        For i = 1 To i32Global
+        baseKey = RegistryKey.OpenBaseKey(hKey, RegistryView.Registry32)
+        For i = 1 To viewCount
             registre = Nothing
             If (i <> 1) Then
-                If (reg32 IsNot Nothing) Then
-                    reg32.Close()
+                If (baseKey IsNot Nothing) Then
+                    baseKey.Close()
                 End If
                 ' The 32-bit base key is closed before the 64-bit one replaces it, so only one
                 ' base key is open at a time.
-                reg32 = RegistryKey.OpenBaseKey(hKey, RegistryView.Registry64)
+                baseKey = RegistryKey.OpenBaseKey(hKey, RegistryView.Registry64)
             End If
-            If reg32 IsNot Nothing Then
-                registre = reg32.OpenSubKey(SubKeyPath, False)
+            If baseKey IsNot Nothing Then
+                registre = baseKey.OpenSubKey(SubKeyPath, False)
                 If (registre IsNot Nothing) Then
                     loc_Rep = registre.GetValue(value, Nothing)
                     ' A value found in the 32-bit view is returned at once, and the 64-bit view is
@@ -51,15 +51,15 @@ Module SysUtils
                     If loc_Rep IsNot Nothing Then
                         Res = loc_Rep
                         registre.Close()
-                        reg32.Close()
+                        baseKey.Close()
                         Return Res
                     End If
                     registre.Close()
                 End If
             End If
         Next
-        If (reg32 IsNot Nothing) Then
-            reg32.Close()
+        If (baseKey IsNot Nothing) Then
+            baseKey.Close()
         End If
         ' Reaching here means neither view holds the value, so Nothing is returned.
         If registre Is Nothing Then
@@ -71,8 +71,8 @@ Module SysUtils
 
 err_Renamed:
         ' On any error both keys are closed, and the function returns Nothing after the popup.
-        If (reg32 IsNot Nothing) Then
-            reg32.Close()
+        If (baseKey IsNot Nothing) Then
+            baseKey.Close()
         End If
         If (registre IsNot Nothing) Then
             registre.Close()

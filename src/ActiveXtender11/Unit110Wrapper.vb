@@ -127,18 +127,18 @@ Class Unit110Wrapper
     ''' Must run before any forwarded member. The identification reference is always set, but the
     ''' unit and utilities references are set only for version 1.1.
     ''' </summary>
-    Friend Sub setUnit(ByRef un93_100 As Object, ByRef v As COIdentifiers.COVersions)
+    Friend Sub setUnit(ByRef unit As Object, ByRef v As COIdentifiers.COVersions)
         'configuration registration
         m_unitVersion = v
         If (v = COIdentifiers.COVersions.COV110) Then
-            m_unit110 = un93_100
-            m_Ut110 = un93_100
+            m_unit110 = unit
+            m_Ut110 = unit
         End If
-        m_unitId = un93_100
+        m_unitId = unit
         ' The unit may not implement ICapeUnitReport. The failed cast is ignored, m_unitRep keeps
         ' its previous value (Nothing on a new wrapper), and the report members then do nothing.
         On Error Resume Next
-        m_unitRep = un93_100
+        m_unitRep = unit
     End Sub
     ''' <summary>
     ''' Same steps as Initialize, for callers inside the assembly.

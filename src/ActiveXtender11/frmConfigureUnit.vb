@@ -49,7 +49,7 @@ Partial Friend Class frmConfigureUnit
         End Set
     End Property
     Private Sub updateMatrix(ByRef grid As System.Windows.Forms.DataGridView, ByRef row As Integer, ByRef Col As Integer)
-        Dim compName As String = getTextFromGrid(grid, row, 1)
+        Dim portTypeText As String = getTextFromGrid(grid, row, 1)
         Dim portDir As String = getTextFromGrid(grid, row, 2)
         Dim portName As String = getTextFromGrid(grid, row, 0)
 
@@ -60,7 +60,7 @@ Partial Friend Class frmConfigureUnit
             putTextToGrid(grid, row, Col, cboEntries.Text)
             ' Columns are read as 0 port ID, 1 port type and 2 direction. Connect takes them in
             ' the order direction, type, port.
-            parent_Renamed.Connect(portDir, compName, portName, currentMatter)
+            parent_Renamed.Connect(portDir, portTypeText, portName, currentMatter)
             ' The grid is rebuilt from the unit after connecting, so the cell shows what the unit
             ' accepted, not only what was typed.
             parent_Renamed.FillConnectionsMatrix(grid)
@@ -339,12 +339,12 @@ bye:
         'connections as well as configure the unit
         'unit port creation
         Dim cci As ICapeUtilities
-        Dim err2 As Short
+        Dim editResult As Short
         cci = parent_Renamed.capeunit
         ' Zero means the unit's editor completed without error. Any other value is sent to
         ' TraceCOError and nothing is refreshed.
-        err2 = cci.Edit()
-        If (err2 = 0) Then
+        editResult = cci.Edit()
+        If (editResult = 0) Then
             'no error code
             'if the Edit completed without error, then unit converged
             'validation is not very useful for an unit producing products per se
@@ -453,7 +453,7 @@ bye:
 
     Friend Sub Display(ByRef title As String, ByRef amode As FormShowStyle)
         On Error GoTo Exception
-        Dim allcouse As Boolean, unknownThermoDesc As String
+        Dim allUseCOMThermo As Boolean, unknownThermoDesc As String
         MyBase.Text = title 'title bar
         ' Row 1, column 3 is the material name cell, the only editable column of the connection
         ' grid.
@@ -471,10 +471,10 @@ bye:
         'writes unit name and description to the com layer
 
 
-        allcouse = allStreamsUseCOMThermo()
+        allUseCOMThermo = allStreamsUseCOMThermo()
         ' The Thermo tab is shown unless the host is HYSYS 3.1 and every connected stream uses
         ' COMThermo.
-        If Not isHYSYS31() Or Not allcouse Then
+        If Not isHYSYS31() Or Not allUseCOMThermo Then
             unknownThermoDesc = "For HYSYS to be able to calculate activity values, please manually select the COMThermo models to be used for each phase.  Consult the release notes for more information."
             If isHYSYS31() Then
                 lblThermoDescription.Text = "Some streams connected to the unit have been configured with a non-COMThermo fluidpackage.  " & unknownThermoDesc
@@ -562,8 +562,8 @@ Exception:
     End Sub
 
     Private Sub fgConnections_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles fgConnections.Click
-        Dim aPort As String
-        Dim aComp As String
+        Dim portDir As String
+        Dim portTypeText As String
         ' With no selected cell the combo is cleared, and its candidate list is not regenerated.
         If fgConnections.SelectedCells.Count > 0 Then
             With fgConnections.SelectedCells.Item(0)
@@ -571,11 +571,11 @@ Exception:
                 rowfgConnections = .RowIndex
             End With
 
-            aComp = getTextFromGrid(fgConnections, fgConnections.SelectedCells.Item(0).RowIndex, 1)
-            aPort = getTextFromGrid(fgConnections, fgConnections.SelectedCells.Item(0).RowIndex, 2)
+            portTypeText = getTextFromGrid(fgConnections, fgConnections.SelectedCells.Item(0).RowIndex, 1)
+            portDir = getTextFromGrid(fgConnections, fgConnections.SelectedCells.Item(0).RowIndex, 2)
             ' The candidate streams depend on the row's port type (column 1) and direction (column
             ' 2).
-            parent_Renamed.GenerateAttachables(cboEntries, aPort, aComp)
+            parent_Renamed.GenerateAttachables(cboEntries, portDir, portTypeText)
             If Not (fgConnections.SelectedCells.Item(0).Value Is Nothing) Then
                 cboEntries.Text = fgConnections.SelectedCells.Item(0).Value.ToString()
             Else
@@ -632,7 +632,7 @@ Exception:
     Private Sub fgConnections_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles fgConnectionsEntry.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
-        Dim portname, compName, portDir, matName As String
+        Dim portname, portTypeText, portDir, matName As String
         If accelerators(Me, KeyCode, Shift) = True Then Exit Sub
         If Not clipboardStroke(fgConnections, eventArgs.KeyCode, eventArgs.Shift, eventArgs.Control) Then
 
@@ -641,12 +641,12 @@ Exception:
             If eventArgs.KeyCode = System.Windows.Forms.Keys.Delete Then
                 ' user wants to delete connection
                 portDir = getTextFromGrid(fgConnections, rowfgConnections, 2)
-                compName = getTextFromGrid(fgConnections, rowfgConnections, 1)
+                portTypeText = getTextFromGrid(fgConnections, rowfgConnections, 1)
                 portname = getTextFromGrid(fgConnections, rowfgConnections, 0)
                 matName = getTextFromGrid(fgConnections, rowfgConnections, 3)
                 'delete
                 cboEntries.Text = vbNullString
-                parent_Renamed.Disconnect(portDir, compName, portname, matName)
+                parent_Renamed.Disconnect(portDir, portTypeText, portname, matName)
                 parent_Renamed.FillConnectionsMatrix(fgConnections)
                 Call parent_Renamed.UpdateTraceWindow(txtTrace, True)
                 Exit Sub

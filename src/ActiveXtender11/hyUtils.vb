@@ -931,45 +931,45 @@ End Function
 ' MODIFIED function has been modify to work for 2.4 version of hysys
 Public Function HYSYSreplaceAttachedStreamSpecial(ByRef op As HYSYS._IOperation, ByRef currentStreamName As String, ByRef newStreamName As String) As HYSYS.ProcessStream
 	'case 1 and 2: easy
-	Dim boop As HYSYS.BackDoor = op
-	Dim HysysVar, arrValues, arrackdr As Object
+	Dim bdop As HYSYS.BackDoor = op
+	Dim HysysVar, portVar, backdoorPaths As Object
 	Dim i, arrIdx As Short
 	Dim intlObjVar As HYSYS.InternalObjectVariable
 	Dim intlObjFlVar As HYSYS.InternalObjectFlexVariable
 	Dim newStream As HYSYS.ProcessStream, OutValue As Object
 	' Each path is tried in order. A single-object variable matches on the stream name; an object
 	' list matches on position.
-	addToVariant(arrackdr, ":MaterialStream.500.[]")
-	addToVariant(arrackdr, ":MaterialStream.503.[]")
-	addToVariant(arrackdr, ":MaterialStream.502")
-	addToVariant(arrackdr, ":MaterialStream.601")
-	addToVariant(arrackdr, ":MaterialStream.602")
-	addToVariant(arrackdr, ":MaterialStream.603")
-	addToVariant(arrackdr, ":MaterialStream.604")
-	addToVariant(arrackdr, ":MaterialStream.605")
-	addToVariant(arrackdr, ":Stream.607.[]")
+	addToVariant(backdoorPaths, ":MaterialStream.500.[]")
+	addToVariant(backdoorPaths, ":MaterialStream.503.[]")
+	addToVariant(backdoorPaths, ":MaterialStream.502")
+	addToVariant(backdoorPaths, ":MaterialStream.601")
+	addToVariant(backdoorPaths, ":MaterialStream.602")
+	addToVariant(backdoorPaths, ":MaterialStream.603")
+	addToVariant(backdoorPaths, ":MaterialStream.604")
+	addToVariant(backdoorPaths, ":MaterialStream.605")
+	addToVariant(backdoorPaths, ":Stream.607.[]")
 	
 	' when the loop leaves, if i is beyond the list then there is no
 	' attachment otherwise hysysvar is one of the following values
-	For i = 0 To UBound(arrackdr)
-        HysysVar = boop.item(arrackdr(i))
+	For i = 0 To UBound(backdoorPaths)
+        HysysVar = bdop.item(backdoorPaths(i))
 		If Not HysysVar Is Nothing Then
-			arrValues = HysysVar.variable
+			portVar = HysysVar.variable
 			' Case 1.
 	    	' when the attachment is a Property then
 	    	' hysysVar has two values:
 	    	'	1) is known (type boolean) to track when there is attachment at the port
             '	2) the pointer to the feedstream
-			If TypeOf arrValues Is HYSYS.InternalObjectVariable Then
-				intlObjVar = arrValues
+			If TypeOf portVar Is HYSYS.InternalObjectVariable Then
+				intlObjVar = portVar
 				If intlObjVar.isKnown Then
                     ' A known port holding another stream moves on to the next path.
                     If Not sameString(intlObjVar.Object.name, currentStreamName) Then GoTo nextiteration
 					Exit For
 				End If
 				' case 2.
-			ElseIf TypeOf arrValues Is HYSYS.InternalObjectFlexVariable Then
-				intlObjFlVar = arrValues
+			ElseIf TypeOf portVar Is HYSYS.InternalObjectFlexVariable Then
+				intlObjFlVar = portVar
 				HysysVar = intlObjFlVar.Objects
                 arrIdx = findPosition(HysysVar, currentStreamName)
                 If arrIdx >= 0 Then Exit For
@@ -978,7 +978,7 @@ Public Function HYSYSreplaceAttachedStreamSpecial(ByRef op As HYSYS._IOperation,
 nextiteration: 
 	Next 
 	
-	If i > UBound(arrackdr) Then
+	If i > UBound(backdoorPaths) Then
 		' When no path holds the stream, popup 100 is shown and Nothing is returned.
 		popUpError(100, "Stream " & currentStreamName & " is not connected to column " & op.name)
 		Exit Function
@@ -990,7 +990,7 @@ nextiteration:
         newStream = HYSYSfindStream(op.Flowsheet, newStreamName)
     End If
 
-    If TypeOf arrValues Is HYSYS.InternalObjectVariable Then
+    If TypeOf portVar Is HYSYS.InternalObjectVariable Then
         intlObjVar.Object = newStream
     Else
         ' Only the matched position changes; the whole array is then written back through Objects.
@@ -1325,24 +1325,24 @@ End Function
 ' setSpreadCell: set value of given cell of the optimizer spreadsheet
 ' Call setSpreadCell(simcase,"B18", "rng2")
 Public Sub setSpreadCell(ByRef simcase As HYSYS.SimulationCase, ByRef celltag As String, ByRef value As Object)
-	Dim oSpreadsheet As HYSYS.SpreadsheetOp, y As HYSYS.SpreadsheetCell
+	Dim oSpreadsheet As HYSYS.SpreadsheetOp, cell As HYSYS.SpreadsheetCell
 	
 	On Error GoTo catchError
     oSpreadsheet = getOptSpreadsheet(simcase)
-    y = oSpreadsheet.Cell(celltag)
+    cell = oSpreadsheet.Cell(celltag)
     ' Only String and Double values are written; other numeric types such as Integer fall to popup
     ' 153.
     Select Case VarType(value)
         Case VariantType.String
-            y.CellText = value
+            cell.CellText = value
         Case VariantType.Double
-            y.CellValue = value
+            cell.CellValue = value
             ' After writing, the value is read back. Above 1 % relative error it is rewritten
             ' times 100, so 0.25 becomes 25. A second mismatch shows popup 154 and leaves the
             ' scaled value in the cell.
-            If CalcRelError(value, y.CellValue) > 0.01 Then
-                y.CellValue = value * 100
-                If CalcRelError(value, y.CellValue) > 0.01 Then
+            If CalcRelError(value, cell.CellValue) > 0.01 Then
+                cell.CellValue = value * 100
+                If CalcRelError(value, cell.CellValue) > 0.01 Then
                     popUpError(154, "Unit error when value " & value & "setting in cell " & celltag, "setSpreadCell")
                 End If
             End If
@@ -1355,7 +1355,7 @@ catchError:
     popUpError(118, "Cell " & celltag & " in Optimizer spreadsheet could not be modified", "setSpreadCell")
 End Sub
 Public Function getCellDoubleValue(ByRef cell As HYSYS.SpreadsheetCell, ByRef cellDescription As String) As Double
-    Dim dblVar As String
+    Dim errMsg As String
     On Error GoTo catchError
     Dim errcode As Short
     ' -32767 is the result on every failure path.
@@ -1366,19 +1366,19 @@ Public Function getCellDoubleValue(ByRef cell As HYSYS.SpreadsheetCell, ByRef ce
         ' From here on, errors go to the caller instead of the handler below.
         On Error GoTo 0
         errcode = 155
-        dblVar = "should contain a numeric value and it contains '" & cell.CellText & _
+        errMsg = "should contain a numeric value and it contains '" & cell.CellText & _
             "'. Please review that the HYSYS case fulfill the Extension requirements."
     ElseIf Not cell.IsValid Then
         errcode = 169
-        dblVar = "Value of " & cellDescription & "in Optimizer spreadsheet is Invalid" & WHY_INVALID_MSG
+        errMsg = "Value of " & cellDescription & "in Optimizer spreadsheet is Invalid" & WHY_INVALID_MSG
     Else
         If cell.AttachmentType = HYSYS.SSCellAttachmentTypeEnum_enum.sscaImport Then
             If Not cell.Variable.IsValid Then
                 errcode = 170
-                dblVar = "Status of imported " & cellDescription & "in Optimizer spreadsheet is Invalid" & WHY_INVALID_MSG
+                errMsg = "Status of imported " & cellDescription & "in Optimizer spreadsheet is Invalid" & WHY_INVALID_MSG
             ElseIf Not cell.Variable.IsKnown Then
                 errcode = 171
-                dblVar = "Value of imported " & cellDescription & "in Optimizer spreadsheet is Unknown" & WHY_INVALID_MSG
+                errMsg = "Value of imported " & cellDescription & "in Optimizer spreadsheet is Unknown" & WHY_INVALID_MSG
             Else
                 getCellDoubleValue = cell.Variable.value
             End If
@@ -1391,7 +1391,7 @@ Public Function getCellDoubleValue(ByRef cell As HYSYS.SpreadsheetCell, ByRef ce
         If Len(cellDescription) = 0 Then
             getCellDoubleValue = -32767
         Else
-            popUpError(errcode, dblVar)
+            popUpError(errcode, errMsg)
         End If
     End If
     Exit Function
