@@ -677,8 +677,7 @@ refused:
         For Each r As Object In reports
             combo.Items.Add(CStr(r))
         Next
-        Dim selected As Integer = combo.Items.IndexOf(IIf(keepSelection, previous, m_unit.selectedReport))
-        combo.SelectedIndex = Math.Max(selected, 0)
+        combo.SelectedIndex = Math.Max(combo.Items.IndexOf(IIf(keepSelection, previous, m_unit.selectedReport)), 0)
     End Sub
 
     Friend Function requestSelectedUnitReport() As String
@@ -701,14 +700,12 @@ End Class
     Dim m_PMEListener As PMEinterfaces.ICapeListener
 
     Private Sub Class_Initialize_Renamed()
-        Dim o As Object
         ' With the path left out, GetObject attaches to an instance of "PMEAgent.Agent" that is
         ' already running rather than starting one. If no agent is running it raises an error, so
         ' the constructor fails too.
-        o = GetObject(, "PMEAgent.Agent")
         ' The late-bound object is cast to ICapeListener only at run time, because Option Strict
         ' is Off.
-        m_PMEListener = o
+        m_PMEListener = GetObject(, "PMEAgent.Agent")
     End Sub
     Public Sub New()
         MyBase.New()
@@ -718,9 +715,7 @@ End Class
     ''' Repeats the constructor's lookup and replaces the stored agent reference with a fresh one.
     ''' </summary>
     Friend Sub InitPMEListener()
-        Dim o As Object
-        o = GetObject(, "PMEAgent.Agent")
-        m_PMEListener = o
+        m_PMEListener = GetObject(, "PMEAgent.Agent")
     End Sub
     Private Sub Class_Terminate_Renamed()
         m_PMEListener = Nothing

@@ -47,10 +47,8 @@ Module COGents
                     'WDATA passes on changes in Variables located outside the COGent
                     'so here the USER paased EDF config is read
                     'connection to the flowsheet
-                    Dim leftMsg As String
                     ' Strips the prefix: "WDATAFeed" gives "Feed".
-                    leftMsg = Right(msg, Len(msg) - Len("WDATA"))
-                    EDFConfig.Value = WDATA(ActX, leftMsg)
+                    EDFConfig.Value = WDATA(ActX, Right(msg, Len(msg) - Len("WDATA")))
                 
                 ElseIf msg = "RDATA" Then
                     'RDATA reports changes of properties from the unit's kernel to HYSYS
@@ -59,11 +57,9 @@ Module COGents
                    RDATA(EDFConfig, ActX)
                 
                 ElseIf sameId(msg, "DisconnectPort") Then
-                    Dim EDF As String
                     ' The parentheses pass a copy of Value, so WDATA cannot write back into
                     ' EDFConfig through its ByRef parameter.
-                    EDF = WDATA(ActX, (EDFConfig.Value)) 'fetch the latest info from X = connect here
-                    disconnectPorts(EDF, ActX)
+                    disconnectPorts(WDATA(ActX, (EDFConfig.Value)), ActX) 'fetch the latest info from X = connect here
                 ElseIf msg = "Notify" Then
                     Dim listener As CapeMonitoring
                     ' The constructor already attaches to the agent, and InitPMEListener attaches
@@ -126,12 +122,10 @@ Module COGents
         doc = New DOMDocument60
         doc.loadXML(content)
         ' <unit nameOfUnit="Mixer"> ... </unit>
-        Dim childNodes As IXMLDOMNodeList
-        childNodes = doc.documentElement.childNodes
         Dim child As IXMLDOMElement
         Dim portElement As IXMLDOMElement
         Dim portsChild As IXMLDOMNodeList
-        For Each child In childNodes
+        For Each child In doc.documentElement.childNodes
             'of the childNodes the <ports> -tag is extracted
             If child.nodeName = "ports" Then
                 portsChild = child.childNodes

@@ -326,11 +326,8 @@ Friend Module COIdentifiers
     Public Function isCapePhase(ByRef phase As String) As Boolean
         'actually, only phase ids are checked here. In future releases a check of
         ' the real name list will be done instead
-        Dim str_Renamed As String
-
         isCapePhase = True
-        str_Renamed = CapeId(phase)
-        Select Case str_Renamed
+        Select Case CapeId(phase)
             Case CapeId(phVAPOR)
             Case CapeId(phLIQUID)
             Case CapeId(phSOLID)
@@ -347,11 +344,8 @@ Friend Module COIdentifiers
 
     'Checks if the passed string represents a supported CAPE-OPEN calculation type name.
     Public Function isCapeCalcType(ByRef ctype_Renamed As String) As Boolean
-        Dim str_Renamed As String
-
         isCapeCalcType = True
-        str_Renamed = CapeId(ctype_Renamed)
-        Select Case str_Renamed
+        Select Case CapeId(ctype_Renamed)
             ' An empty calculation type is accepted alongside Mixture.
             Case CapeId(ctMIXTURE), ""
             Case CapeId(ctPURE)
@@ -363,11 +357,8 @@ Friend Module COIdentifiers
 
     'Checks if the passed string represents a supported CAPE-OPEN basis value.
     Public Function isCapeBasis(ByRef basis As String) As Boolean
-        Dim str_Renamed As String
-
         isCapeBasis = True
-        str_Renamed = CapeId(basis)
-        Select Case str_Renamed
+        Select Case CapeId(basis)
             ' An empty basis is accepted, matching getBasis, which yields no basis for properties
             ' outside acceptsMoleBasis.
             Case ""
@@ -383,13 +374,10 @@ Friend Module COIdentifiers
 
     'Checks if the passed string represents a physical property specifiable for a pure substance.
     Public Function maybePure(ByRef propName As String) As Boolean
-        Dim str_Renamed As String
-
         maybePure = False 'default if no match found
-        str_Renamed = CapeId(propName)
         ' Temperature and pressure match a case with no body and so stay False, as do flows and
         ' fractions. Every other property counts as specifiable for a pure substance.
-        Select Case str_Renamed
+        Select Case CapeId(propName)
             Case CapeId(PpTEMPERATURE)
             Case CapeId(PpPRESSURE)
             Case Else
@@ -407,11 +395,8 @@ Friend Module COIdentifiers
 
     'Checks whether a (physical or calculated) property is associated to phases (to compositions) or not
     Public Function measuresFractionsOrFlows(ByRef propName As String) As Boolean
-        Dim str_Renamed As String
-
         measuresFractionsOrFlows = True
-        str_Renamed = CapeId(propName)
-        Select Case str_Renamed
+        Select Case CapeId(propName)
             Case CapeId(PpFLOW), CapeId(PpTOTALFLOW), CapeId(PpPHASEFRACTION), CapeId(PpFRACTION)
             Case Else
                 measuresFractionsOrFlows = False
@@ -447,11 +432,8 @@ Friend Module COIdentifiers
     ' (to be replaced by a real info from PME)
     'N.B.: a CO bug here : volume should have a mass in the denominator.
     Public Function hasMassInDenominator(ByRef propName As String) As Boolean
-        Dim str_Renamed As String
-
         hasMassInDenominator = True
-        str_Renamed = CapeId(propName)
-        Select Case str_Renamed
+        Select Case CapeId(propName)
             ' Volume, enthalpy, entropy and heat capacity report a mass in the denominator, as
             ' does anything rooted in enthalpy, such as "enthalpy.Dtemperature".
             Case CapeId(PpVOLUME), CapeId(PpENTHALPY), CapeId(PpENTROPY), CapeId(PpHEATCAPACITY)
@@ -584,13 +566,10 @@ Friend Module COIdentifiers
     End Function
 
     Public Function acceptsOnlyOverall(ByRef nonConstProp As String) As Boolean
-        Dim str_Renamed As String
-
         acceptsOnlyOverall = True
         ' Compared with the raw constants, not their CapeId forms, so a match relies on
         ' Utils.CaseId producing these exact spellings.
-        str_Renamed = Utils.CaseId(nonConstProp)
-        Select Case str_Renamed
+        Select Case Utils.CaseId(nonConstProp)
             Case "temperature", PpPRESSURE, PpTOTALFLOW
             Case Else
                 acceptsOnlyOverall = False
@@ -763,11 +742,8 @@ Friend Module COIdentifiers
 
     'Checks if a phase name denotes a two-phase specification
     Public Function isTwoPhase(ByRef phaseName As String) As Boolean
-        Dim str_Renamed As String
-
         isTwoPhase = True
-        str_Renamed = CapeId(phaseName)
-        Select Case str_Renamed
+        Select Case CapeId(phaseName)
             Case CapeId(phVAPORLIQUID), CapeId(phLIQUIDLIQUID)
             Case Else
                 isTwoPhase = False
@@ -1033,9 +1009,7 @@ procerror:
     End Function
 
     Public Function portDirectionVal(ByRef dir_Renamed As String) As CAPEOPEN.CapePortDirection
-        Dim str_Renamed As String
-        str_Renamed = Utils.CaseId(dir_Renamed)
-        Select Case str_Renamed
+        Select Case Utils.CaseId(dir_Renamed)
             Case Utils.CaseId(INLET_STR)
                 portDirectionVal = CAPEOPEN.CapePortDirection.CAPE_INLET
             Case Utils.CaseId(OUTLET_STR)

@@ -656,10 +656,7 @@ L0:
 
     Function isTBPprop(ByRef COpropName As String) As Boolean
         isTBPprop = True
-        Dim res As String
-
-        res = CapeId(COpropName)
-        Select Case res
+        Select Case CapeId(COpropName)
             Case CapeId("TBPCurve")
             Case CapeId("CutPointCurve")
             Case CapeId("D86CorrectedCurve")
@@ -706,10 +703,7 @@ L0:
                 bptu.BPCurveBasis = HYSYS.BPCurveBasis_enum.bpcb_MassFraction
             End If
 
-            Dim str As String
-            str = CapeId(name)
-
-            Select Case str
+            Select Case CapeId(name)
                 Case CapeId("TBPCurve")
                     getUtilityVariable = bptu.TBPCurve
 

@@ -31,9 +31,7 @@ Module FormUtils
             If Not grid.CurrentCell.Value Is Nothing Then
                 ' The clipboard is cleared only when there is a value to put on it.
                 My.Computer.Clipboard.Clear()
-                Dim val As String
-                val = grid.CurrentCell.Value.ToString
-                My.Computer.Clipboard.SetText(val)
+                My.Computer.Clipboard.SetText(grid.CurrentCell.Value.ToString)
             End If
         End If
     End Sub

@@ -170,7 +170,7 @@ Partial Public Class MaterialClass
     ''' </summary>
     Private ReadOnly Property getECapeUser() As CAPEOPEN.ECapeUser
         Get
-            Return CType(m_error, CAPEOPEN.ECapeUser)
+            Return m_error
         End Get
     End Property
     Private ReadOnly Property ECapeRoot_name() As String Implements CAPEOPEN.ECapeRoot.name
@@ -266,7 +266,7 @@ Partial Public Class MaterialClass
             ' this order.
             ReDim m_compIds(m_numcomps - 1)
             For i As Integer = 0 To m_numcomps - 1
-                cp = DirectCast(m_fluid.Components.Item(i), Component)
+                cp = m_fluid.Components.Item(i)
                 m_compIds(i) = cp.name
             Next
         Else
@@ -336,16 +336,12 @@ Partial Public Class MaterialClass
         SetPropAuto(m_mo, "pressure", pres_KPa, phaseType)
 
         m_numcomps = m_fluid.Components.Count
-        Dim mf As Object
-        mf = m_fluid.MolarFractions.Values
         ' Fractions are always written on the Overall phase, whatever phaseType is.
-        SetPropAuto(m_mo, "fraction", mf, "Overall")
+        SetPropAuto(m_mo, "fraction", m_fluid.MolarFractions.Values, "Overall")
 
-        Dim flash_Type As String
         Dim Specv1, Specv2 As Object
         Dim SolnType As String
-        flash_Type = "TP"
-        MakeFlashSpec(flash_Type, Specv1, Specv2, SolnType)
+        MakeFlashSpec("TP", Specv1, Specv2, SolnType)
 
         ' The material is attached to the routine's context before CalcEquilibrium, so the flash
         ' acts on m_mo.
@@ -601,14 +597,12 @@ L1:
         'Component is defined regardless if it has an element or not.  This might be easier to implement.
         Dim i As Short
         Dim ind() As Object
-        Dim comp_casno As String
         compIds_To_CASnos = True
         ReDim ind(UBound(compIds))
 
         outCasnos = ind
         For i = LBound(compIds) To UBound(compIds)
-            comp_casno = compId_To_CASno(compIds(i))
-            outCasnos(i) = comp_casno
+            outCasnos(i) = compId_To_CASno(compIds(i))
             If outCasnos(i) = Nothing Then
                 compIds_To_CASnos = False
                 Exit Function
@@ -856,11 +850,9 @@ L0:
     ''' </summary>
     Friend Function isCapeOpenProp(ByVal propName As String) As Boolean
         Dim prop As Object
-        Dim itr_propName As String
         isCapeOpenProp = True
         If isDerivative(propName) Then
-            itr_propName = getRootProperty(propName)
-            propName = itr_propName
+            propName = getRootProperty(propName)
         End If
 
         For Each prop In ImplementedProps
@@ -1254,8 +1246,7 @@ L1:
         Dim cparm As Component
         Dim outval As Object
         cparm = comp
-        Dim lookup As String = CapeId(coprop)
-        Select Case lookup
+        Select Case CapeId(coprop)
             Case CapeId("iupacName")
                 outval = cparm.name
             Case CapeId("molecularWeight")

@@ -44,12 +44,10 @@ Public Class UtilsHy3
 
   Dim compropPkg As HYSYS.COMPropPkg
   Dim phaseType As HYSYS.PhaseType_enum
-  Dim phaseTyLvar As Object
 
   compropPkg = CType(HyPropPackage, HYSYS.PropPackage)
   ' Only 4 selects the vapour phase. Every other value is calculated as liquid.
-  phaseTyLvar = IIf(PhaseTypeModelEnum = 4, HYSYS.PhaseType_enum.ptVapourPhase, HYSYS.PhaseType_enum.ptLiquidPhase)
-  phaseType = CType((phaseTyLvar), HYSYS.PhaseType_enum)
+  phaseType = CType(IIf(PhaseTypeModelEnum = 4, HYSYS.PhaseType_enum.ptVapourPhase, HYSYS.PhaseType_enum.ptLiquidPhase), HYSYS.PhaseType_enum)
   COMThermoPropertyCalculation = compropPkg.PropertyArrayCalculation(T, p, moleFraction, phaseType, COMThermoPropName)
   Exit Function
 

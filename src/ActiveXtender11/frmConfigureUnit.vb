@@ -264,8 +264,7 @@ done:
 
     Private Sub fgVariables_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles fgVariables.DoubleClick
         ' Chr(0) keeps a double click from being taken as Escape.
-        Dim KeyCode As Char = Chr(0)
-        Me.fgVariables_enterDblClick(KeyCode)
+        Me.fgVariables_enterDblClick(Chr(0))
     End Sub
 
     Private Sub Form_Initialize_Renamed()
@@ -388,12 +387,10 @@ bye:
         Dim varName As String
         Dim pcap As ICapeParameter
         Dim VecSize As Integer
-        Dim cellValue As String
-        cellValue = getTextFromGrid(fgVariables, rowfgVariables, 5)
         ' Column 5 shows "[...]" for array parameters. Escape (27) never opens the vector
         ' dialogue. The function returns True for any array cell, even when nothing is shown, so
         ' callers do not forward the key to cboEntries.
-        If cellValue = "[...]" And KeyCode <> Chr(27) Then
+        If getTextFromGrid(fgVariables, rowfgVariables, 5) = "[...]" And KeyCode <> Chr(27) Then
             fgVariables_enterDblClick = True 'detect error signature
             If Not vectFrm Is Nothing Then
                 If Not vectFrm.Visible Then
@@ -438,8 +435,7 @@ bye:
         Else
             ' The key code is passed as a character so that Escape (27) matches the check in
             ' fgVariables_enterDblClick.
-            Dim varString As Char = ChrW(eventArgs.KeyCode)
-            handled = fgVariables_enterDblClick(varString)
+            handled = fgVariables_enterDblClick(ChrW(eventArgs.KeyCode))
             If handled Then
                 'fine, we just showed up the vector dialogue.
             Else
@@ -528,7 +524,6 @@ Exception:
 #Region "Private methods"
     Private Function allStreamsUseCOMThermo() As Boolean
 
-        Dim answer As Boolean = True
         With parent_Renamed
             ' With no connected materials, the answer rests on the flowsheet fluid package, and
             ' only on HYSYS 3.1.
@@ -544,7 +539,7 @@ Exception:
                 End If
             Next
         End With
-        allStreamsUseCOMThermo = answer
+        allStreamsUseCOMThermo = True
     End Function
 #End Region
 
@@ -666,7 +661,6 @@ Exception:
 
     Private Sub fgVariables_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles fgVariables.Click
         Dim aParamSpec As ICapeOptionParameterSpec
-        Dim cellText As String
 
         If fgVariables.SelectedCells.Count > 0 Then
             With fgVariables.SelectedCells.Item(0)
@@ -686,8 +680,7 @@ Exception:
             cboEntries.Items.Clear()
         End If
 
-        cellText = getTextFromGrid(fgVariables, rowfgVariables, colfgVariables)
-        cboEntries.Text = cellText
+        cboEntries.Text = getTextFromGrid(fgVariables, rowfgVariables, colfgVariables)
     End Sub
     Private Sub fgVariables_EnterCell(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DataGridViewCellEventArgs) Handles fgVariables.CellEnter
         fgVariables_ClickEvent(fgVariables, New System.EventArgs())

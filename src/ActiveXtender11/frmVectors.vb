@@ -102,8 +102,7 @@ errHandler:
         ' msgs holds error messages from on-line validation
         Dim msgs As String
 
-        Dim check As Boolean
-        check = m_param.Validate(msgs)
+        m_param.Validate(msgs)
 
         getValidMsg = msgs
 
@@ -312,8 +311,7 @@ errHandler:
 
         ' Put parameter values on grid listing
 
-        Dim iret As Short
-        iret = parent_Renamed.FillVectorVariableMatrix(varName, fgValues, lblType, lblAdjustFactor)
+        parent_Renamed.FillVectorVariableMatrix(varName, fgValues, lblType, lblAdjustFactor)
         ' set selected cell in value column
         SelectCell(fgValues, 0, 3)
 

@@ -300,15 +300,13 @@ catchError:
 	Private Function LookUpComponentToID(ByRef nameIn As String, ByRef useCAsno As Boolean) As Integer
 		Dim i As Integer
 		Dim compName As String, compName2 As String, compName2Up As String
-		Dim l As Integer
 		' Each call is logged and scans up to 2000 entries linearly.
 		Call logVar("LookUpComponentToID: SLOW!!")
 		'has found a case that compName was not ok when called from slvrparm
 		compName2 = Trim(nameIn)
 		' Spaces are trimmed first, then only one trailing Chr(0) is removed.
 		If Right(compName2, 1) = Chr(0) Then
-			l = Len(compName2)
-			compName2 = Left(compName2, l - 1)
+			compName2 = Left(compName2, Len(compName2) - 1)
 		End If
 		' Both sides are upper-cased before the binary compare, so the match ignores case.
 		compName2Up = UCase(compName2)
@@ -459,10 +457,8 @@ End Function
 '	-status  can be false or true at the end of this call. 
 ' -------------------------------------------------------------------------
 Public Function WaitTillModifiable(ByRef hycontainer As HYSYS.ExtnUnitOperationContainer, ByRef hvar As HYSYS._HVariable, Optional ByVal maxIterations As Short = 0, Optional ByVal sleepLength As Short = 0) As Boolean
-	Dim status As Double
 	' Status 1 selects the CanModify test in waitTillVarStatus.
-	status = 1
-    Return waitTillVarStatus(hycontainer, hvar, status, maxIterations, sleepLength)
+    Return waitTillVarStatus(hycontainer, hvar, 1, maxIterations, sleepLength)
 End Function
 Public Function waitTillVarStatus(ByRef hycontainer As HYSYS.ExtnUnitOperationContainer, ByRef hvar As HYSYS._HVariable, ByRef status As Double, Optional ByVal maxIterations As Short = 0, Optional ByVal sleepLength As Short = 0) As Boolean
 	' first, wait till hysys allows modifications
@@ -720,20 +716,16 @@ Public Function OptimizerStatusToMsg(ByRef stats As Double, ByRef statusCol As S
 	End Select
 End Function
 Public Function OptimizerStatusMsg(ByRef sc As HYSYS.SimulationCase, ByRef statusCol As Short) As String
-	Dim stats As Double
-	stats = OptimizerStatus(sc)
-	OptimizerStatusMsg = OptimizerStatusToMsg(stats, statusCol)
+	OptimizerStatusMsg = OptimizerStatusToMsg(OptimizerStatus(sc), statusCol)
 	
 End Function
 Public Function OptimizerIsRunning(ByRef sc As HYSYS.SimulationCase) As Boolean
 	OptimizerIsRunning = OptimizerStatus(sc) = HYSYSOptimizerStatus.hosRunning
 End Function
 Public Function OptimizerHasSucceeded(ByRef sc As HYSYS.SimulationCase)
-	Dim stats As Double
-	stats = OptimizerStatus(sc)
 	' Only the two convergence codes count as success; hosProceed does not.
 	OptimizerHasSucceeded = True
-	Select Case stats
+	Select Case OptimizerStatus(sc)
 		Case HYSYSOptimizerStatus.hosSmallDeltaF, HYSYSOptimizerStatus.hosSmallDeltax
 		Case Else
 			OptimizerHasSucceeded = False
@@ -1149,14 +1141,13 @@ End Function
 Public Function HYSYSfindFromOps(ByRef op As HYSYS._IOperation, ByRef dir_Renamed As HYSYSportDirection, ByRef OpTypename As String) As HYSYS._IOperation
 	Dim q As New Collection
 	Dim seen As New Collection
-    Dim n As Integer = 1
     Dim o As HYSYS._IOperation
 	Dim s As HYSYS.ProcessStream
     On Error GoTo catchError
     q.Add(op)
     seen.Add(op, op.name)
     While q.Count > 0
-        o = q(n)
+        o = q(1)
         If sameString(o.TypeName, OpTypename) Then Return o
 		' IIf evaluates both arguments, so both the attached feeds and the attached products are
 		' read for every operation visited.

@@ -460,7 +460,7 @@ er:
                 ret = "Variant"
             Case Else
                 If vt > VariantType.Array Then
-                    ret = "Array of " & varTypeName(CShort(vt - VariantType.Array))
+                    ret = "Array of " & varTypeName(vt - VariantType.Array)
                 Else
                     ret = "<Unknown> (" & vt & ")"
                 End If
@@ -871,9 +871,7 @@ er:
         Dim i As Integer
 
         Dim ret As Object
-        Dim [var] As VariantType
-        [var] = getVarType(matrix2D) - VariantType.Array
-        v = createArray([var], CShort(UBound(matrix2D, 1) - LBound(matrix2D, 1) + 1))
+        v = createArray(getVarType(matrix2D) - VariantType.Array, CShort(UBound(matrix2D, 1) - LBound(matrix2D, 1) + 1))
         For i = LBound(v, 1) To UBound(v, 1)
             v(i) = matrix2D(i, colNumber)
         Next i
@@ -1028,10 +1026,7 @@ er:
 
 
     Public Function editReal(ByVal v As Double, Optional ByVal decimals As Object = Nothing, Optional ByVal exp As Object = Nothing) As String
-        Dim val_Renamed As String
-        val_Renamed = v
-
-        editReal = val_Renamed
+        editReal = v
 
     End Function
     ''' <summary>
@@ -1142,9 +1137,7 @@ er:
         fullpath = Trim(fullpath)
         For i = Len(fullpath) To 1 Step -1
             If Mid(fullpath, i, 1) = "\" Then
-                Dim path As String
-                path = Left(fullpath, i)
-                getCurrentDLLPath = path
+                getCurrentDLLPath = Left(fullpath, i)
                 Exit Function
             End If
         Next i
@@ -1193,12 +1186,10 @@ er:
         libFilename = libFilename & libName & ".dll"
 
         Dim TheFPointer As Integer
-        Dim nameToCall As String
-        nameToCall = libFilename
 
-        LoadLib = LoadLibrary(nameToCall)
+        LoadLib = LoadLibrary(libFilename)
         If LoadLib < 1 Then
-            errorMsg = "Library not found at " & nameToCall
+            errorMsg = "Library not found at " & libFilename
             Exit Function
         End If
 
