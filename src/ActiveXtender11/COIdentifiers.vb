@@ -570,7 +570,7 @@ Friend Module COIdentifiers
         ' Compared with the raw constants, not their CapeId forms, so a match relies on
         ' Utils.CaseId producing these exact spellings.
         Select Case Utils.CaseId(nonConstProp)
-            Case "temperature", PpPRESSURE, PpTOTALFLOW
+            Case PpTEMPERATURE, PpPRESSURE, PpTOTALFLOW
             Case Else
                 acceptsOnlyOverall = False
         End Select
@@ -603,8 +603,8 @@ Friend Module COIdentifiers
         acceptsMoleBasis = True
         normProp = CapeId(rootProp)
         Select Case normProp
-            Case CapeId(PpDENSITY), CapeId(PpENTHALPY), CapeId(PpENTROPY), CapeId(PpEXCESSENTHALPY), CapeId(PpEXCESSENTROPY), CapeId("excessEnergy"), _
-                 CapeId(PpEXCESSHELMHOLTZFREEENERGY), CapeId("excessEnergy"), CapeId(PpEXCESSVOLUME), _
+            Case CapeId(PpDENSITY), CapeId(PpENTHALPY), CapeId(PpENTROPY), CapeId(PpEXCESSENTHALPY), CapeId(PpEXCESSENTROPY), CapeId(PpEXCESSGIBBSFREEENERGY), _
+                 CapeId(PpEXCESSHELMHOLTZFREEENERGY), CapeId(PpEXCESSENERGY), CapeId(PpEXCESSVOLUME), _
                  CapeId(PpFLOW), CapeId(PpFRACTION), _
                  CapeId(PpGIBBSFREEENERGY), _
                  CapeId(PpHEATCAPACITY), CapeId(PpHEATCAPACITYCV), CapeId(PpHELMHOLTZFREEENERGY), _
@@ -828,8 +828,8 @@ Friend Module COIdentifiers
         ' Same list as acceptsMoleBasis, but applied to the whole name rather than its root, so a
         ' derivative prints an empty basis slot.
         Select Case CapeId(variantToStrAlways(pq.PropNames, Nothing, False))
-            Case CapeId(PpDENSITY), CapeId(PpENTHALPY), CapeId(PpENTROPY), CapeId(PpEXCESSENTHALPY), CapeId(PpEXCESSENTROPY), CapeId("excessEnergy"), _
-                CapeId(PpEXCESSHELMHOLTZFREEENERGY), CapeId("excessEnergy"), CapeId(PpEXCESSVOLUME), _
+            Case CapeId(PpDENSITY), CapeId(PpENTHALPY), CapeId(PpENTROPY), CapeId(PpEXCESSENTHALPY), CapeId(PpEXCESSENTROPY), CapeId(PpEXCESSGIBBSFREEENERGY), _
+                CapeId(PpEXCESSHELMHOLTZFREEENERGY), CapeId(PpEXCESSENERGY), CapeId(PpEXCESSVOLUME), _
                 CapeId(PpFLOW), CapeId(PpFRACTION), _
                 CapeId(PpGIBBSFREEENERGY), _
                 CapeId(PpHEATCAPACITY), CapeId(PpHEATCAPACITYCV), CapeId(PpHELMHOLTZFREEENERGY), _

@@ -922,7 +922,7 @@ L0:
             Case CapeId("energy")
                 getValueSpecialProps = _
                     phase.MolarEnthalpy.getValue("J/gmole") - _
-                    8.314472 * phase.temperature.getValue("K") * (phase.Compressibility - 1)
+                    UcMOLARGASCONSTANT * phase.temperature.getValue("K") * (phase.Compressibility - 1)
                 If Not moleBasis Then
                     'get mass qunatities
                     getValueSpecialProps = (getValueSpecialProps / phase.MolecularWeightValue) * 1000
@@ -932,7 +932,7 @@ L0:
                 getValueSpecialProps = _
                     phase.MolarEnthalpy.getValue("J/gmole") - _
                     phase.temperature.getValue("K") * (phase.MolarEntropy.getValue("J/gmole-K") + _
-                    8.314472 * (phase.Compressibility - 1))
+                    UcMOLARGASCONSTANT * (phase.Compressibility - 1))
 
                 If Not moleBasis Then
                     'get mass quantities 

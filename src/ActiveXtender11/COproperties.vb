@@ -26,20 +26,20 @@ Module COProperties
         Dim aprostate As Short
 
         aProperty = CreateCOProperty("enthalpy", _
-            1, "J/gmole", "J/kg")
+            COProperty.COargGroup.coag_scalarvector, "J/gmole", "J/kg")
         aProperty.initPermissions(True, False)
 
 
         aProperty = CreateCOProperty("entropy", _
-            1, "J/gmole-K", "J/kg-K")
+            COProperty.COargGroup.coag_scalarvector, "J/gmole-K", "J/kg-K")
         aProperty.initPermissions(True, False)
 
         aProperty = CreateCOProperty("fraction", _
-            2)
+            COProperty.COargGroup.coag_Vector)
         aProperty.initPermissions(True, False)
 
         aProperty = CreateCOProperty("flow", _
-            2, "gmole/s", "kg/s")
+            COProperty.COargGroup.coag_Vector, "gmole/s", "kg/s")
         ' Flow gets different permissions depending on the simulator version. At 3870 or above it
         ' gets the same permissions as the other properties.
         If hyUtils.GetHyVersion() >= 3870 Then 'hysys 2004
@@ -51,50 +51,50 @@ Module COProperties
         aProperty.initHYCO("kgmole/s", 1000.0#, 0)
 
         aProperty = CreateCOProperty("phaseFraction", _
-            4)
+            COProperty.COargGroup.coag_scalar)
         aProperty.initPermissions(True, True)
 
         aProperty = CreateCOProperty("totalFlow", _
-            4, "gmole/s", "kg/s")
+            COProperty.COargGroup.coag_scalar, "gmole/s", "kg/s")
         aProperty.initPermissions(True, False)
         aProperty.initHYCO("kgmole/s", 1000.0#, 0)
 
         aProperty = CreateCOProperty("temperature", _
-            4, "K")
+            COProperty.COargGroup.coag_scalar, "K")
         aProperty.initPermissions(True, False)
 
         aProperty = CreateCOProperty("pressure", _
-            4, "Pa")
+            COProperty.COargGroup.coag_scalar, "Pa")
         aProperty.initPermissions(True, False)
         aProperty.initHYCO("kPa", 1000.0#)
 
         aProperty = CreateCOProperty("surfaceTension", _
-            4, "N/m")
+            COProperty.COargGroup.coag_scalar, "N/m")
         ' One dyne/cm is 0.001 N/m.
         aProperty.initHYCO("dyne/cm", 1 / 1000)
 
         aProperty = CreateCOProperty("compressibility", _
-            4)
+            COProperty.COargGroup.coag_scalar)
         aProperty = CreateCOProperty("compressibilityFactor", _
-            4)
+            COProperty.COargGroup.coag_scalar)
         aProperty = CreateCOProperty("heatCapacity", _
-            1, "J/gmole-K", "J/kg-K")
+            COProperty.COargGroup.coag_scalarvector, "J/gmole-K", "J/kg-K")
         aProperty = CreateCOProperty("viscosity", _
-            1, "Pa-s")
+            COProperty.COargGroup.coag_scalarvector, "Pa-s")
         aProperty = CreateCOProperty("thermalConductivity", _
-            1, "W/m-K")
+            COProperty.COargGroup.coag_scalarvector, "W/m-K")
         aProperty = CreateCOProperty("volume", _
-            1, "m3/gmole", "kg/m3")
+            COProperty.COargGroup.coag_scalarvector, "m3/gmole", "kg/m3")
         aProperty.initHYCOPow(1.0#, -1.0#)
 
         aProperty = CreateCOProperty("density", _
-            1, "gmole/m3", "kg/m3")
+            COProperty.COargGroup.coag_scalarvector, "gmole/m3", "kg/m3")
         aProperty.initHYCO("kgmole/m3", 1000.0#)
 
         ' These group codes are shared by the dew-point, petroleum and curve entries below.
-        aprocateg = 68
-        aproptypes = 100
-        aprostate = 98
+        aprocateg = COProperty.COargGroup.coag_constProp Or COProperty.COargGroup.coag_scalar
+        aproptypes = COProperty.COargGroup.coag_constProp Or COProperty.COargGroup.coag_petroProp Or COProperty.COargGroup.coag_scalar
+        aprostate = COProperty.COargGroup.coag_constProp Or COProperty.COargGroup.coag_petroProp Or COProperty.COargGroup.coag_Vector
         aProperty = CreateCOProperty("dewPointTemperature", _
             aprocateg, "K")
 
@@ -117,7 +117,7 @@ Module COProperties
             aproptypes)
         aProperty.SetPetroProp("Acentricity")
         aProperty = CreateCOProperty("MolecularWeight", _
-            1)
+            COProperty.COargGroup.coag_scalarvector)
         aProperty.SetPetroProp("Molecular Weight")
         aProperty = CreateCOProperty("LiquidDensity", _
             aproptypes, "gmole/m3", "kg/m3")
@@ -157,30 +157,30 @@ Module COProperties
         ' Nothing.
         If hyUtils.isHYSYS3() Then
             aProperty = CreateCOProperty("fugacityCoefficient", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
             aProperty.initHYCOexp(1)
             aProperty = CreateCOProperty("LogFugacity", _
-                130, "Pa")
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector, "Pa")
             ' The offset ln(1000) ≈ 6.908 is the gap between the natural log of a pressure in Pa
             ' and the same pressure in kPa.
             aProperty.initHYCO("", 1, Math.Log(1000))
             aProperty = CreateCOProperty("fugacity", _
-                130, "Pa")
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector, "Pa")
             aProperty.initHYCOexp(1)
             aProperty.initHYCO("", 1000)
             aProperty = CreateCOProperty("logFugacityCoefficient", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
             aProperty = CreateCOProperty("activityCoefficient", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
             aProperty.initHYCOexp(1)
             aProperty = CreateCOProperty("activity", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
             aProperty.initHYCOexp(1)
             aProperty = CreateCOProperty("kvalue", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
             aProperty.initHYCOexp(1)
             aProperty = CreateCOProperty("logKvalue", _
-                130)
+                COProperty.COargGroup.coag_COMThermo Or COProperty.COargGroup.coag_Vector)
         End If
     End Sub
 

@@ -8,11 +8,11 @@ Module FormUtils
 
         ' Copy is tested first, so Control+Shift with the shared key code copies rather than
         ' pastes.
-        If (control And (KeyCode = 67 Or KeyCode = 45)) Then 'Copy
+        If (control And (KeyCode = Keys.C Or KeyCode = Keys.Insert)) Then 'Copy
             EditCopy(grid)
-        ElseIf (control And KeyCode = 88) Or (shift And KeyCode = 46) Then 'Cut
+        ElseIf (control And KeyCode = Keys.X) Or (shift And KeyCode = Keys.Delete) Then 'Cut
             EditCut(grid)
-        ElseIf (control And KeyCode = 86) Or (shift And KeyCode = 45) Then 'Paste
+        ElseIf (control And KeyCode = Keys.V) Or (shift And KeyCode = Keys.Insert) Then 'Paste
             EditPaste(grid)
         ElseIf Not control Then
             clipboardStroke = False

@@ -301,7 +301,7 @@ Partial Public Class MaterialClass
 
         m_fluid.MolarFlow.SetValue(molarFlow, "gmole/s")
         ' Kelvin to degrees Celsius, e.g. 298.15 → 25.
-        m_fluid.Temperature.SetValue(temp_K - 273.15)
+        m_fluid.Temperature.SetValue(temp_K - K_TO_C)
         m_fluid.Pressure.SetValue(pres_kPa)
         m_fluid.MolarFractions.SetValues(MF)
 
@@ -324,7 +324,7 @@ Partial Public Class MaterialClass
 
         Dim molarFlow As Object = m_fluid.MolarFlow.GetValue("gmole/s")
         ' Degrees Celsius to kelvin, e.g. 25 → 298.15.
-        Dim temp_K As Object = m_fluid.Temperature.Value + 273.15
+        Dim temp_K As Object = m_fluid.Temperature.Value + K_TO_C
         ' kPa to Pa, e.g. 101.325 → 101325.
         Dim pres_KPa As Object = m_fluid.Pressure.Value * 1000
 
@@ -725,7 +725,7 @@ L0:
     ''' Degrees Celsius to kelvin.
     ''' </summary>
     Friend Function getTdegK() As Double
-        Return (m_fluid.TemperatureValue + 273.15)
+        Return (m_fluid.TemperatureValue + K_TO_C)
     End Function
     ''' <summary>
     ''' Returned in kPa, unlike the Pa values written to m_mo.
@@ -1254,7 +1254,7 @@ L1:
             Case CapeId("structureFormula")
                 outval = Trim(cparm.Formula)
             Case CapeId("normalBoilingPoint")
-                outval = cparm.NormalBoilingPointValue + 273.15
+                outval = cparm.NormalBoilingPointValue + K_TO_C
             Case CapeId("liquidDensityAt25C")
                 outval = cparm.StdLiquidDensity.GetValue("kg/m3")
                 ' Converts kg/m3 to mol/m3: multiply by 1000 g/kg, then divide by the molecular
@@ -1265,7 +1265,7 @@ L1:
                 outval = cparm.HeatOfFormation.Value
             Case CapeId("criticalTemperature")
                 ' Degrees Celsius to kelvin, as for normalBoilingPoint.
-                outval = cparm.CriticalTemperature.Value + 273.15
+                outval = cparm.CriticalTemperature.Value + K_TO_C
             Case CapeId("criticalPressure")
                 ' kPa to Pa.
                 outval = cparm.CriticalPressure.Value * 1000
@@ -1279,7 +1279,7 @@ L1:
                 ' Zc = Pc·Vc/(R·Tc), with Pc in Pa, Vc in m3/mol, R in J/(mol·K) and Tc in K. For
                 ' example, 4599 kPa, 9.86e-5 m3/mol and 190.56 K give 453.46 / 1584.4 ≈ 0.286.
                 outval = cparm.CriticalPressure.Value * 1000 * _
-                  cparm.CriticalVolume.GetValue("m3/gmole") / (8.314472 * _
+                  cparm.CriticalVolume.GetValue("m3/gmole") / (UcMOLARGASCONSTANT * _
                   cparm.CriticalTemperature.GetValue("K"))
             Case CapeId("liquidVolumeAt25C")
                 ' Reciprocal of the mol/m3 density, so the result is m3/mol. It goes through this
@@ -1287,7 +1287,7 @@ L1:
                 outval = 1 / getCompConstFromHy("liquidDensityAt25C", comp)
             Case CapeId("DipoleMoment")
                 ' Debye to coulomb-metre.
-                outval = cparm.DipoleMomentValue * 3.335641E-30
+                outval = cparm.DipoleMomentValue * DEBYE_TO_SI
             Case CapeId("GyrationRadius")
                 ' Angstrom to metre.
                 outval = cparm.RadiusOfGyrationValue * 1.0E-10

@@ -248,8 +248,8 @@ done:
         'resets all default parameters to default values
         Dim msg As String = "This action will reset all the parameters." + vbCr + vbLf + "Proceed anyway?"
         Dim answer As Short = MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Reset Parameters")
-        ' 7 is the No result, so only Yes continues.
-        If answer <> 7 Then 'not NO
+        ' Only Yes continues.
+        If answer <> MsgBoxResult.No Then 'not NO
             msg = Me.parent_Renamed.ResetAllParams
             ' ResetAllParams returns a message to show, or an empty string when there is nothing
             ' to report.
@@ -403,7 +403,7 @@ bye:
                     VecSize = CType(pcap.Specification, ICapeArrayParameterSpec).Size(0)
 
                     With vectFrm
-                        .Display(pcap, 1, VecSize, pcap.Mode)
+                        .Display(pcap, FormShowStyle.Modal, VecSize, pcap.Mode)
                     End With
                     Me.Select()
                     ' The grids are refilled after Display returns, so that edits made in the

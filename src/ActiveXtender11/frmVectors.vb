@@ -80,8 +80,7 @@ Friend Class frmVectors
         UpdateTraceWindow(txtTrace)
         Exit Function
 errHandler:
-        ' OLE colours are BGR, so &HFF is red.
-        txtTrace.BackColor = ColorTranslator.FromOle(&HFF)
+        txtTrace.BackColor = ColorTranslator.FromOle(hyRED)
         txtTrace.Text = Err.Description
         ' After an error the function returns its text, so callers see the values as not valid.
         readAndValidate = Err.Description
@@ -304,7 +303,7 @@ errHandler:
 
         somethingChanged = False
         txtTrace.Text = "Pending to be Validated"
-        txtTrace.BackColor = ColorTranslator.FromOle(&HFFFF)
+        txtTrace.BackColor = ColorTranslator.FromOle(hyYELLOW)
         m_maxVariables = amaxVariables
 
         m_param = par
@@ -366,7 +365,7 @@ errHandler:
 
             msg = readAndValidate
             If msg <> "" Then
-                txtTrace.BackColor = ColorTranslator.FromOle(&HFF)
+                txtTrace.BackColor = ColorTranslator.FromOle(hyRED)
                 txtTrace.Text = msg
             End If
             ' Refills the grid so it shows the values as the parameter now holds them.

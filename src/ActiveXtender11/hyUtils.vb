@@ -279,7 +279,7 @@ catchError:
 	Private Function fromHysysIdToArrayPos(ByVal hysysId As Integer) As Integer
 		' Ids outside 1 to 4000 become -1, which makes the array read in the callers raise. Ids
 		' from 1000 up move down 2000, so id 3005 becomes position 1005.
-		If hysysId < 1 Or hysysId > MAX_COMP_ID Then hysysId = - 1
+		If hysysId < COMP_ID_FIRST Or hysysId > MAX_COMP_ID Then hysysId = - 1
 		If hysysId >= COMP_ID_GAP_START Then hysysId = hysysId - COMP_ID_GAP_LENGTH
 		fromHysysIdToArrayPos = hysysId
 	End Function
@@ -1350,7 +1350,7 @@ Public Function getCellDoubleValue(ByRef cell As HYSYS.SpreadsheetCell, ByRef ce
     On Error GoTo catchError
     Dim errcode As Short
     ' -32767 is the result on every failure path.
-    getCellDoubleValue = -32767
+    getCellDoubleValue = HYSYS.EmptyValue_enum.HEmpty
     ' Label or unknown cells give code 155, an invalid cell 169, and an imported variable that is
     ' invalid 170 or unknown 171.
     If cell.Type = HYSYS.SSCellTypeEnum_enum.ssctLabel Or cell.Type = HYSYS.SSCellTypeEnum_enum.ssctUnknown Then
@@ -1380,7 +1380,7 @@ Public Function getCellDoubleValue(ByRef cell As HYSYS.SpreadsheetCell, ByRef ce
     If errcode > 0 Then
         ' An empty cellDescription suppresses the popup and just returns -32767.
         If Len(cellDescription) = 0 Then
-            getCellDoubleValue = -32767
+            getCellDoubleValue = HYSYS.EmptyValue_enum.HEmpty
         Else
             popUpError(errcode, errMsg)
         End If

@@ -162,10 +162,9 @@ Module Utils
                 combo.Text = Chr(KeyCode)
             Else
                 Select Case KeyCode
-                    ' NumPad0 to NumPad9 are key codes 96 to 105, so subtracting 96 gives the
-                    ' digit; NumPad7 (103) gives 7.
-                    Case 96 To 105
-                        combo.Text = KeyCode - 96
+                    ' Subtracting NumPad0 gives the digit; NumPad7 gives 7.
+                    Case System.Windows.Forms.Keys.NumPad0 To System.Windows.Forms.Keys.NumPad9
+                        combo.Text = KeyCode - System.Windows.Forms.Keys.NumPad0
                     Case System.Windows.Forms.Keys.Subtract    ' i.e. '-'
                         combo.Text = "-"
                     Case System.Windows.Forms.Keys.Decimal     ' on numeric keypad
