@@ -2,8 +2,8 @@
 ' members the extension uses, with values kept in the host's internal units (temperature C,
 ' pressure kPa, molar flow kgmole/s) and converted for the units the code names. A case's trace
 ' lines are kept so that a run can show them. Setting a variable whose TriggerSolve is on makes
-' the container run the extension's Execute, as the host's solver would. Types that only utilities
-' no job calls declare are bare declarations (HYSYSBare.vb).
+' the container run the extension's Execute, as the host's solver would. Types that only unused
+' utilities declare are bare declarations (HYSYSBare.vb).
 Imports System.Collections.Generic
 
 Namespace HYSYS
@@ -820,7 +820,7 @@ Public Class Component
         End Get
     End Property
 
-    ' Constants that only utilities no job calls read; the stand-in leaves them unknown.
+    ' Constants that only unused utilities read; the stand-in leaves them unknown.
     Public ReadOnly Property MolecularWeightValue As Double = EmptyValue_enum.HEmpty
     Public ReadOnly Property NormalBoilingPointValue As Double = EmptyValue_enum.HEmpty
     Public ReadOnly Property DipoleMomentValue As Double = EmptyValue_enum.HEmpty

@@ -1,5 +1,5 @@
 ' Stand-in for the host program's type library HYSYS: bare declarations of the types that only
-' utilities no job calls use, with what the compiler needs.
+' unused utilities use, with what the compiler needs.
 Namespace HYSYS
 
 Public Enum BPCurveBasis_enum

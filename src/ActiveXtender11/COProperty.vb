@@ -445,7 +445,7 @@ Class COProperty
     Friend Function propIsOnPhase(ByRef hyphase As HYcallbacks) As Boolean
         propIsOnPhase = False
         If Not hyphase.fluidPhase Is Nothing Then
-            If TypeOf hyphase.fluidpHase Is HYSYS.FluidPhase Then
+            If TypeOf hyphase.fluidPhase Is HYSYS.FluidPhase Then
                 propIsOnPhase = True
             End If
         End If

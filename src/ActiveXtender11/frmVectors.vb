@@ -282,7 +282,7 @@ errHandler:
     '------------------------------------------------------------------------------------------
     '  display parent  form
     '
-    '  inputs:  Par ICareParameter array parameter
+    '  inputs:  Par ICapeParameter array parameter
     '           WinMode 1 - modal, 2 - modeless, 0 - just reset
     '           maxVariables maximum number of variables
     '           VarMode   0 if Input, 1 if Output  (output will disable some buttons)
